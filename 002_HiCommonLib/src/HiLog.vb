@@ -69,7 +69,7 @@ Public Class HiLog
         ' Left-pads with zeros to a fixed width. Month 3 becomes "03" and year 7 becomes "0007".
         tmpYear = Right("0000" & Year(tmpLogDateTime), 4)
         tmpMonth = Right("00" & Month(tmpLogDateTime), 2)
-        tmpDay = Right("00" & Day(tmpLogDateTime), 2)
+        tmpDay = Right("00" & DateAndTime.Day(tmpLogDateTime), 2)
 
         Select Case mLogUnitInAFile
             Case LogUnitInAFile.Ever

@@ -87,6 +87,49 @@ Public Class StackedButtonGroup
     End Function
     Public Sub LoadFormObj()
     End Sub
+    ''' <summary>
+    ''' Lays out the caption row from tmpTop and, when open, the items below it, one row each,
+    ''' indented and mRowGap apart. tmpTop comes back past the group.
+    ''' </summary>
+    Public Sub LayoutFormObj(ByRef tmpTop As Integer)
+        Dim tmpMenu As ucStackedButtonMenu = mucStackedButtonMenu
+        Dim tmpArea As Rectangle = tmpMenu.mRectContent
+        mRectCaption = New Rectangle(tmpArea.X, tmpTop, tmpArea.Width, tmpMenu.mRowHeight)
+        LayoutImageAndText(mRectCaption, mImageKey, mRectCaptionImage, mRectCaptionText)
+        tmpTop = mRectCaption.Bottom
+
+        If Not IsOpen Then
+            mRectContent = Rectangle.Empty
+            For Each tmpItem As StackedButtonItem In mStackedButtonItems
+                tmpItem.mRect = Rectangle.Empty
+            Next
+            Exit Sub
+        End If
+
+        Dim tmpContentTop As Integer = tmpTop + tmpMenu.mRowGap
+        Dim tmpItemTop As Integer = tmpContentTop + tmpMenu.mRowGap
+        For Each tmpItem As StackedButtonItem In mStackedButtonItems
+            tmpItem.mRect = New Rectangle(tmpArea.X + tmpMenu.mIndentForItemButton, tmpItemTop, tmpArea.Width - tmpMenu.mIndentForItemButton, tmpMenu.mRowHeight)
+            LayoutImageAndText(tmpItem.mRect, tmpItem.mImageKey, tmpItem.mRectImage, tmpItem.mRectText)
+            tmpItemTop = tmpItem.mRect.Bottom + tmpMenu.mRowGap
+        Next
+        mRectContent = New Rectangle(tmpArea.X, tmpContentTop, tmpArea.Width, tmpItemTop - tmpContentTop)
+        tmpTop = mRectContent.Bottom
+    End Sub
+    ''' <summary>
+    ''' The image, when the key is set, sits centred at the row's left; the text follows it.
+    ''' </summary>
+    Private Sub LayoutImageAndText(ByVal tmpRow As Rectangle, ByVal tmpImageKey As String, ByRef tmpRectImage As Rectangle, ByRef tmpRectText As Rectangle)
+        Dim tmpMenu As ucStackedButtonMenu = mucStackedButtonMenu
+        Dim tmpX As Integer = tmpRow.X + tmpMenu.mGapBetweenImageAndText
+        tmpRectImage = Rectangle.Empty
+        If Not String.IsNullOrEmpty(tmpImageKey) AndAlso tmpMenu.mImageList IsNot Nothing Then
+            Dim tmpSize As Size = tmpMenu.mImageList.ImageSize
+            tmpRectImage = New Rectangle(tmpX, tmpRow.Y + (tmpRow.Height - tmpSize.Height) \ 2, tmpSize.Width, tmpSize.Height)
+            tmpX = tmpRectImage.Right + tmpMenu.mGapBetweenImageAndText
+        End If
+        tmpRectText = New Rectangle(tmpX, tmpRow.Y, tmpRow.Right - tmpX, tmpRow.Height)
+    End Sub
     Public Sub Draw(tmpGraphics As Graphics)
         If Not mRectCaption.IsEmpty Then
             tmpGraphics.FillRectangle(mucStackedButtonMenu.mGroupCaptionBackBrush, mRectCaption)

@@ -363,7 +363,11 @@ Public Class ucHiCalendarControlButton
     End Function
 
     Sub OpencalendarBox()
+        If IsCalendarBoxVisible = True Then
+            Return
+        End If
 
+        IsCalendarBoxVisible = True
     End Sub
 
     Sub HidecalendarBox()

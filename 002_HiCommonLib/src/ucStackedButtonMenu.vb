@@ -131,6 +131,19 @@ Partial Public Class ucStackedButtonMenu
 	Public Sub LoadFormObj()
 		LayoutFormObj()
 	End Sub
+	''' <summary>
+	''' The client area holds the groups one under another, mRowGap apart; only the open group
+	''' gets a content area under its caption.
+	''' </summary>
+	Public Sub LayoutFormObj()
+		mRectContent = ClientRectangle
+		Dim top As Integer = mRectContent.Y
+		For Each StackedButtonGroup As StackedButtonGroup In mStackedButtonGroups
+			StackedButtonGroup.LayoutFormObj(top)
+			top += mRowGap
+		Next
+		Invalidate()
+	End Sub
 
 #Region "Property"
 	Public Property ImageList As ImageList

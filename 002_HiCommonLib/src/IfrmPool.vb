@@ -1,0 +1,5 @@
+''' <summary>
+''' The owner handed to frmPool.LoadFormObj.
+''' </summary>
+Public Interface IfrmPool
+End Interface
