@@ -117,7 +117,9 @@ namespace AlarmCallerEditor {
             for(byte i = 0; i < mNotifyTargets.Count; i++) {
                 tmpNotifyTarget = mNotifyTargets[i];
                 tmpADN = new ADN();
-                tmpSelectResult = tmpADN.Make(tmpADN.ID, tmpADN.DialingNumber, tmpADNFileID, out tmpUserInfo);
+                // A voice target's name gets the "V" plus repeat count prefix, as on the SIM.
+                string tmpPhoneID = (tmpNotifyTarget.mbByVoice ? "V" + tmpNotifyTarget.mVoiceRepeatCount : "") + tmpNotifyTarget.mPhoneID;
+                tmpSelectResult = tmpADN.Make(tmpPhoneID, tmpNotifyTarget.PhoneNumber, tmpADNFileID, out tmpUserInfo);
                 if(!tmpSelectResult) { tmpErrorMessage = AlarmCallerEditorCfgResx.strSaveNotifyTargetsFailedInvalidContactsData + "\n" + tmpUserInfo; return false; }
                 APDUResponse tmpWriteRecordResponse = null;
                 tmpUserInfo = null;
@@ -130,7 +132,15 @@ namespace AlarmCallerEditor {
 
         //保存报警区域
         public bool SaveSMS(ICard tmpICard) {
-            return true;
+            // "A" or "R", the zone and the text, alarm before reset, as LoadSMS reads them back;
+            // empty texts are left out.
+            List<string> tmpSMSTexts = new List<string>();
+            foreach(AlarmZone tmpAlarmZone in mAlarmZones) {
+                if(!string.IsNullOrEmpty(tmpAlarmZone.AlarmSMSText)) tmpSMSTexts.Add("A" + tmpAlarmZone.Zone + tmpAlarmZone.AlarmSMSText);
+                if(!string.IsNullOrEmpty(tmpAlarmZone.ResetSMSText)) tmpSMSTexts.Add("R" + tmpAlarmZone.Zone + tmpAlarmZone.ResetSMSText);
+            }
+            string tmpErrorMessage;
+            return SIMUtil.WriteSMSFile(tmpICard, tmpSMSTexts, out tmpErrorMessage);
         }
 
         //校验参数

@@ -383,10 +383,9 @@ namespace AlarmCallerEditor
 			// Only accept "verify CHV1 command" now.
 			APDUCommand tmpAPDUCommand;
 
-			// The padded PIN buffer is not handed to this command, and tmpCHVNo is not used; P2 is
-			// fixed at 0x01.
+			// Instruction 0x20 is Verify CHV; P2 carries tmpCHVNo and the padded PIN is the data.
 			tmpAPDUCommand = new APDUCommand(0xA0,
-				0x20, 0x00, 0x01, null, 0x00);
+				0x20, 0x00, tmpCHVNo, tmpPinBytesFixedLength8, 8);
 			tmpAPDUResponse = tmpICard.Transmit(tmpAPDUCommand);
 
 			// To get command result. Windows Card Reader

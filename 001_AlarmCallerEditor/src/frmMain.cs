@@ -328,12 +328,13 @@ namespace AlarmCallerEditor
                             }
 
 
+                            // The grid is unbound while LoadADN refills the list (Mono's grid
+                            // throws when a bound list that allows new rows grows), and setting
+                            // the source again rebinds it to the same list instance.
+                            bsNotifyTarget.DataSource = null;
                             mSMSAlarmCallerCfg.LoadADN(tmpADNList);
 
 
-                            // Setting the source to null first makes the binding source rebind
-                            // even when LoadADN keeps the same list instance.
-                            bsNotifyTarget.DataSource = null;
                             bsNotifyTarget.DataSource = mSMSAlarmCallerCfg.mNotifyTargets;
                             dgvNotifyTarget.Refresh();
 
@@ -705,6 +706,8 @@ namespace AlarmCallerEditor
             {
 
 
+                // Unbound while the targets are refilled, as in ReadFromSIM.
+                bsNotifyTarget.DataSource = null;
                 mSMSAlarmCallerCfg.ClearNotifyTargets();
 
                 for (int i = 0; i < mSMSAlarmCallerCfg.mAlarmZones.Length; i++)
@@ -799,6 +802,7 @@ namespace AlarmCallerEditor
 
 
 
+                bsNotifyTarget.DataSource = mSMSAlarmCallerCfg.mNotifyTargets;
                 dgvAlarmZone.Refresh();
                 // Column 0 holds the read-only zone number, so the cursor goes to the first row's
                 // alarm text.
