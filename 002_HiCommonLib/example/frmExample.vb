@@ -25,6 +25,7 @@ Public Class frmExample
     Private WithEvents btnDateTime As New Button With {.Text = "Date-time...", .Location = New Point(100, 10), .Size = New Size(100, 30)}
     Private WithEvents btnProgress As New Button With {.Text = "Progress", .Location = New Point(210, 10), .Size = New Size(100, 30)}
     Private WithEvents btnList As New Button With {.Text = "List", .Location = New Point(430, 10), .Size = New Size(60, 30)}
+    Private WithEvents chkYearView As New CheckBox With {.Text = "Year view", .Location = New Point(100, 45), .Width = 100}
     Private WithEvents UcCalendarButton As New ucHiCalendarControlButton With {.Location = New Point(10, 10), .Size = New Size(80, 60)}
     Private UcMenu As New ucStackedButtonMenu With {.Location = New Point(10, 80), .Size = New Size(180, 300)}
     Private UcLine As New ucLineV With {.Location = New Point(200, 80), .Size = New Size(10, 300)}
@@ -42,7 +43,7 @@ Public Class frmExample
     Public Sub New()
         Text = "HiCommonLib example"
         ClientSize = New Size(500, 420)
-        Controls.AddRange(New Control() {UcCalendarButton, btnDateTime, btnProgress, txtHost, btnList, UcMenu, UcLine, UcLogTotal, lstFiles, lblResult})
+        Controls.AddRange(New Control() {UcCalendarButton, chkYearView, btnDateTime, btnProgress, txtHost, btnList, UcMenu, UcLine, UcLogTotal, lstFiles, lblResult})
 
         Dim tmpGroup As HiCalendarDateInfoGroup = UcCalendarButton.CreateDateInfoGroup("Marks", "", Nothing)
         tmpGroup.IndicatorBrush = Brushes.Red
@@ -69,6 +70,11 @@ Public Class frmExample
 
     Private Sub UcCalendarButton_OnFormDeactivate() Handles UcCalendarButton.OnFormDeactivate
         WriteLog("Calendar closed, selected: " & String.Join(", ", UcCalendarButton.SelectedDates.ConvertAll(Function(d) d.ToShortDateString)))
+    End Sub
+
+    Private Sub chkYearView_CheckedChanged(sender As Object, e As EventArgs) Handles chkYearView.CheckedChanged
+        UcCalendarButton.ViewType = IIf(chkYearView.Checked, HiCalendarBoxViewType.YearView, HiCalendarBoxViewType.MonthView)
+        WriteLog("Calendar view: " & UcCalendarButton.ViewType.ToString)
     End Sub
 
     Private Sub btnDateTime_Click(sender As Object, e As EventArgs) Handles btnDateTime.Click

@@ -128,6 +128,9 @@ Public Class LogFtpUtilTests
             MLResourceUtil.MLSwitchCultureInfoBySetFile(tmpSetFile)
             Assert.Equal("zh-TW", Thread.CurrentThread.CurrentUICulture.Name)
             Assert.Equal("zh-TW", Thread.CurrentThread.CurrentCulture.Name)
+            File.WriteAllText(tmpSetFile, "xx-Nowhere")
+            MLResourceUtil.MLSwitchCultureInfoBySetFile(tmpSetFile)
+            Assert.Equal("zh-TW", Thread.CurrentThread.CurrentUICulture.Name)
         Finally
             Thread.CurrentThread.CurrentUICulture = tmpOriginal
             Thread.CurrentThread.CurrentCulture = tmpOriginal

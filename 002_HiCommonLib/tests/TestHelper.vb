@@ -1,5 +1,8 @@
 Imports System.Reflection
 
+' The forms share one display, so the tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Runs a control's private event handler the way its button or menu would.
 ''' </summary>
