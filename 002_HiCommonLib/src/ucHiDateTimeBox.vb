@@ -37,6 +37,7 @@ Public Class ucHiDateTimeBox
         If Not mbDisableHiCalendarBox Then
             UcHiCalendarControlButton.LoadFormObj(tmpDateTime)
             UcHiCalendarControlButton.SetFormLocationAndSizeRelatedControl(Me, True, 1.3, 2)
+            RemoveHandler UcHiCalendarControlButton.mfrmCalendarBox.VisibleChanged, AddressOf CalendarBox_VisibleChanged
             AddHandler UcHiCalendarControlButton.mfrmCalendarBox.VisibleChanged, AddressOf CalendarBox_VisibleChanged
         End If
         LayoutFormObj()
