@@ -189,6 +189,7 @@ namespace AlarmCallerEditor
             // 
             // dgvNotifyTarget
             // 
+            this.dgvNotifyTarget.AllowUserToDeleteRows = false;
             this.dgvNotifyTarget.AutoGenerateColumns = false;
             this.dgvNotifyTarget.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize;
             this.dgvNotifyTarget.Columns.AddRange(new System.Windows.Forms.DataGridViewColumn[] {
@@ -204,6 +205,7 @@ namespace AlarmCallerEditor
             this.dgvNotifyTarget.CellClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.dgvNotifyTarget_CellClick);
             this.dgvNotifyTarget.UserDeletingRow += new System.Windows.Forms.DataGridViewRowCancelEventHandler(this.dgvNotifyTarget_UserDeletingRow);
             this.dgvNotifyTarget.SizeChanged += new System.EventHandler(this.dgvNotifyTarget_SizeChanged);
+            this.dgvNotifyTarget.KeyDown += new System.Windows.Forms.KeyEventHandler(this.dgvNotifyTarget_KeyDown);
             // 
             // PhoneID
             // 

@@ -330,7 +330,10 @@ namespace AlarmCallerEditor
 
                             // The grid is unbound while LoadADN refills the list (Mono's grid
                             // throws when a bound list that allows new rows grows), and setting
-                            // the source again rebinds it to the same list instance.
+                            // the source again rebinds it to the same list instance. Emptying the
+                            // list while still bound first puts the grid's position back to -1,
+                            // which Mono's grid needs to survive the rebind.
+                            mSMSAlarmCallerCfg.ClearNotifyTargets();
                             bsNotifyTarget.DataSource = null;
                             mSMSAlarmCallerCfg.LoadADN(tmpADNList);
 
@@ -706,9 +709,10 @@ namespace AlarmCallerEditor
             {
 
 
-                // Unbound while the targets are refilled, as in ReadFromSIM.
-                bsNotifyTarget.DataSource = null;
+                // Emptied while bound, then unbound while the targets are refilled, as in
+                // ReadFromSIM.
                 mSMSAlarmCallerCfg.ClearNotifyTargets();
+                bsNotifyTarget.DataSource = null;
 
                 for (int i = 0; i < mSMSAlarmCallerCfg.mAlarmZones.Length; i++)
                 {
@@ -1087,6 +1091,30 @@ namespace AlarmCallerEditor
             DialogResult tmpDR =MessageBox.Show(tmpS, Application.ProductName, MessageBoxButtons.OKCancel, MessageBoxIcon.Question);
             if (tmpDR == DialogResult.Cancel)
                 e.Cancel = true;
+        }
+
+        /// <summary>
+        /// Delete on one selected target's row asks through dgvNotifyTarget_UserDeletingRow and,
+        /// unless cancelled, removes the target. The grid's own deletion is off, since Mono's grid
+        /// deletes without raising UserDeletingRow.
+        /// </summary>
+        private void dgvNotifyTarget_KeyDown(object sender, KeyEventArgs e)
+        {
+            if (e.KeyCode != Keys.Delete || dgvNotifyTarget.SelectedRows.Count != 1 || dgvNotifyTarget.SelectedRows[0].IsNewRow)
+                return;
+
+            e.Handled = true;
+            DataGridViewRowCancelEventArgs tmpArgs = new DataGridViewRowCancelEventArgs(dgvNotifyTarget.SelectedRows[0]);
+            dgvNotifyTarget_UserDeletingRow(dgvNotifyTarget, tmpArgs);
+            if (!tmpArgs.Cancel)
+            {
+                // With a current cell left, Mono's grid moves onto the new-row line.
+                dgvNotifyTarget.CurrentCell = null;
+                bsNotifyTarget.RemoveAt(tmpArgs.Row.Index);
+            }
+
+            // Mono leaves no control focused when the question closes.
+            dgvNotifyTarget.Focus();
         }
 
     }

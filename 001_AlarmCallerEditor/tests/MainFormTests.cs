@@ -57,18 +57,23 @@ public class MainFormTests
     [Fact]
     public void ClearAllAndTheTargetGridRows()
     {
-        frmMain tmpForm = TestHelper.NewMainForm(new NotifyTarget("Home", "0912345678"));
+        frmMain tmpForm = TestHelper.NewMainForm(new NotifyTarget("Home", "0912345678"), new NotifyTarget("Office", "0223456789"));
         AlarmCallerEditorCfg tmpCfg = tmpForm.mSMSAlarmCallerCfg;
         tmpCfg.mAlarmZones[2].AlarmSMSText = "Fire alarm";
         tmpForm.Show();
+        // Delete on a selected row goes through the grid's own key handling.
         DataGridView tmpGrid = TestHelper.Field<DataGridView>(tmpForm, "dgvNotifyTarget");
-        DataGridViewRowCancelEventArgs tmpDelete = new DataGridViewRowCancelEventArgs(tmpGrid.Rows[0]);
-        using (DialogDriver tmpDriver = new DialogDriver(DialogResult.Cancel))
+        foreach (DialogResult tmpAnswer in new[] { DialogResult.Cancel, DialogResult.OK })
         {
-            TestHelper.Call(tmpForm, "dgvNotifyTarget_UserDeletingRow", tmpGrid, tmpDelete);
-            Assert.Contains("Home", tmpDriver.Messages.Single());
+            tmpGrid.Rows[1].Selected = true;
+            using (DialogDriver tmpDriver = new DialogDriver(tmpAnswer))
+            {
+                TestHelper.Call(tmpGrid, "OnKeyDown", new KeyEventArgs(Keys.Delete));
+                Assert.Contains("Office", tmpDriver.Messages.Single());
+            }
+            Assert.Equal(tmpAnswer == DialogResult.OK ? 1 : 2, tmpCfg.mNotifyTargets.Count);
         }
-        Assert.True(tmpDelete.Cancel);
+        Assert.Equal("Home", tmpCfg.mNotifyTargets.Single().PhoneID);
 
         using (new DialogDriver(DialogResult.OK))
         {
@@ -77,6 +82,32 @@ public class MainFormTests
         }
         Assert.Equal("", tmpCfg.mAlarmZones[2].AlarmSMSText);
         Assert.Empty(tmpCfg.mNotifyTargets);
+        tmpForm.Close();
+    }
+
+    [Fact]
+    public void ReadAndLoadRefillTheBoundTargetGridAnyNumberOfTimes()
+    {
+        TestHelper.UseSampleCard();
+        string tmpPath = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".almc");
+        File.WriteAllText(tmpPath, "\"Guard\",\"0933111222\"\n");
+        Globals.gfrmMain = new frmMain();
+        Globals.gfrmMain.LoadFormObj();
+        frmMain tmpForm = Globals.gfrmMain;
+        tmpForm.Show();
+        string tmpMessage;
+        Assert.True(tmpForm.mSIMCard.Connect(out tmpMessage));
+        DataGridView tmpGrid = TestHelper.Field<DataGridView>(tmpForm, "dgvNotifyTarget");
+        string[] tmpCard = { "Home", "Office" }, tmpFile = { "Guard" };
+        using (new DialogDriver())
+        {
+            foreach (string[] tmpExpected in new[] { tmpCard, tmpCard, tmpFile, tmpCard })
+            {
+                if (tmpExpected == tmpFile) tmpForm.LoadFromFile(tmpPath); else tmpForm.ReadFromSIM();
+                Assert.Equal(tmpExpected, tmpForm.mSMSAlarmCallerCfg.mNotifyTargets.Select(t => t.PhoneID));
+                Assert.Equal(tmpExpected.Length + 1, tmpGrid.Rows.Count);
+            }
+        }
         tmpForm.Close();
     }
 }
