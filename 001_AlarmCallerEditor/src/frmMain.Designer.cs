@@ -203,6 +203,8 @@ namespace AlarmCallerEditor
             this.dgvNotifyTarget.Name = "dgvNotifyTarget";
             this.dgvNotifyTarget.RowTemplate.Height = 24;
             this.dgvNotifyTarget.CellClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.dgvNotifyTarget_CellClick);
+            this.dgvNotifyTarget.CellEndEdit += new System.Windows.Forms.DataGridViewCellEventHandler(this.dgvNotifyTarget_CellEndEdit);
+            this.dgvNotifyTarget.Leave += new System.EventHandler(this.dgvNotifyTarget_Leave);
             this.dgvNotifyTarget.UserDeletingRow += new System.Windows.Forms.DataGridViewRowCancelEventHandler(this.dgvNotifyTarget_UserDeletingRow);
             this.dgvNotifyTarget.SizeChanged += new System.EventHandler(this.dgvNotifyTarget_SizeChanged);
             this.dgvNotifyTarget.KeyDown += new System.Windows.Forms.KeyEventHandler(this.dgvNotifyTarget_KeyDown);

@@ -19,6 +19,11 @@ namespace AlarmCallerEditor
 
         public AlarmCallerEditorCfg mSMSAlarmCallerCfg = new AlarmCallerEditorCfg();
 
+        /// <summary>
+        /// Targets made by bsNotifyTarget_AddingNew since the last EndAddingNotifyTarget.
+        /// </summary>
+        private List<NotifyTarget> mNewNotifyTargets = new List<NotifyTarget>();
+
 
         #region  Construtor, Load and Layout
 
@@ -867,7 +872,7 @@ namespace AlarmCallerEditor
             if (tmpDataGridView.Columns.Count <= 0)
                 return;
 
-            int mywidth = tmpDataGridView.ClientSize.Width;
+            int mywidth = tmpDataGridView.ClientSize.Width - tmpDataGridView.RowHeadersWidth;
             for (int i = 0; i < tmpDataGridView.Columns.Count - 1; i++)
             {
 
@@ -981,6 +986,7 @@ namespace AlarmCallerEditor
         private void bsNotifyTarget_AddingNew(object sender, AddingNewEventArgs e)
         {
             NotifyTarget nf = new NotifyTarget("","");
+            mNewNotifyTargets.Add(nf);
             e.NewObject = nf;
         }
 
@@ -1051,6 +1057,10 @@ namespace AlarmCallerEditor
                 return;
             }
 
+            // Mono's grid, adding a target to an empty list, puts the current cell in the first
+            // column, away from the clicked one.
+            if (dgvNotifyTarget.CurrentCellAddress.X != e.ColumnIndex)
+                dgvNotifyTarget.CurrentCell = dgvNotifyTarget[e.ColumnIndex, dgvNotifyTarget.CurrentCellAddress.Y];
 
             if (dgvNotifyTarget.EditMode != DataGridViewEditMode.EditOnEnter)
             {
@@ -1115,6 +1125,63 @@ namespace AlarmCallerEditor
 
             // Mono leaves no control focused when the question closes.
             dgvNotifyTarget.Focus();
+        }
+
+
+        /// <summary>
+        /// Mono's grid adds the target for its new-row line as soon as the line is entered and
+        /// then takes that bound row for the new-row line: ending an edit there adds and removes
+        /// rows until it throws. The edited new-row line is then already in bsNotifyTarget, which
+        /// never happens with .NET Framework's grid. The new-row line stays off until
+        /// EndAddingNotifyTarget runs, after Mono's grid has finished ending the edit.
+        /// </summary>
+        private void dgvNotifyTarget_CellEndEdit(object sender, DataGridViewCellEventArgs e)
+        {
+            if (e.RowIndex == dgvNotifyTarget.NewRowIndex && e.RowIndex < bsNotifyTarget.Count)
+                dgvNotifyTarget.AllowUserToAddRows = false;
+            if (!dgvNotifyTarget.AllowUserToAddRows)
+                BeginInvoke(new MethodInvoker(EndAddingNotifyTarget));
+        }
+
+        /// <summary>
+        /// A button clicked while a target is being added acts on the list as shown.
+        /// </summary>
+        private void dgvNotifyTarget_Leave(object sender, EventArgs e)
+        {
+            EndAddingNotifyTarget();
+        }
+
+        /// <summary>
+        /// Once the added target's row is left or its edit is ended: keeps the target, drops the
+        /// new targets that stayed empty (nothing typed, or Mono's second AddNew when the position
+        /// was on the last target) and gives the new-row line back. Mono's grid stops taking the
+        /// last target for its new-row line only when it rebinds with the current cell on that
+        /// target; the current cell then goes back to the target it was on.
+        /// </summary>
+        private void EndAddingNotifyTarget()
+        {
+            Point tmpCell = dgvNotifyTarget.CurrentCellAddress;
+            if (dgvNotifyTarget.AllowUserToAddRows || dgvNotifyTarget.IsCurrentCellInEditMode && tmpCell.Y == bsNotifyTarget.Count - 1)
+                return;
+
+            object tmpCurrent = bsNotifyTarget.Current;
+            DataGridViewEditMode tmpEditMode = dgvNotifyTarget.EditMode;
+            dgvNotifyTarget.EditMode = DataGridViewEditMode.EditOnKeystrokeOrF2;
+            bsNotifyTarget.EndEdit();
+            foreach (NotifyTarget tmpnt in mNewNotifyTargets)
+            {
+                if (string.IsNullOrEmpty(tmpnt.PhoneID) && string.IsNullOrEmpty(tmpnt.PhoneNumber))
+                    bsNotifyTarget.Remove(tmpnt);
+            }
+            mNewNotifyTargets.Clear();
+
+            if (bsNotifyTarget.Count > 0)
+                dgvNotifyTarget.CurrentCell = dgvNotifyTarget[tmpCell.X, bsNotifyTarget.Count - 1];
+            dgvNotifyTarget.AllowUserToAddRows = true;
+            dgvNotifyTarget.BindingContext = new BindingContext();
+            dgvNotifyTarget.EditMode = tmpEditMode;
+            if (bsNotifyTarget.IndexOf(tmpCurrent) >= 0)
+                dgvNotifyTarget.CurrentCell = dgvNotifyTarget[tmpCell.X, bsNotifyTarget.IndexOf(tmpCurrent)];
         }
 
     }

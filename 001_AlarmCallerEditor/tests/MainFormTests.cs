@@ -88,15 +88,9 @@ public class MainFormTests
     [Fact]
     public void ReadAndLoadRefillTheBoundTargetGridAnyNumberOfTimes()
     {
-        TestHelper.UseSampleCard();
         string tmpPath = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".almc");
         File.WriteAllText(tmpPath, "\"Guard\",\"0933111222\"\n");
-        Globals.gfrmMain = new frmMain();
-        Globals.gfrmMain.LoadFormObj();
-        frmMain tmpForm = Globals.gfrmMain;
-        tmpForm.Show();
-        string tmpMessage;
-        Assert.True(tmpForm.mSIMCard.Connect(out tmpMessage));
+        frmMain tmpForm = TestHelper.ShownMainFormOnTheSampleCard();
         DataGridView tmpGrid = TestHelper.Field<DataGridView>(tmpForm, "dgvNotifyTarget");
         string[] tmpCard = { "Home", "Office" }, tmpFile = { "Guard" };
         using (new DialogDriver())
@@ -108,6 +102,50 @@ public class MainFormTests
                 Assert.Equal(tmpExpected.Length + 1, tmpGrid.Rows.Count);
             }
         }
+        tmpForm.Close();
+    }
+
+    [Fact]
+    public void TargetsTypedIntoTheNewRowLineAreAddedAndAnUntouchedLineAddsNone()
+    {
+        frmMain tmpForm = TestHelper.ShownMainFormOnTheSampleCard();
+        using (new DialogDriver()) tmpForm.ReadFromSIM();
+        DataGridView tmpGrid = TestHelper.Field<DataGridView>(tmpForm, "dgvNotifyTarget");
+        Func<string[]> tmpTargets = () => tmpForm.mSMSAlarmCallerCfg.mNotifyTargets.Select(t => t.PhoneID + "/" + t.PhoneNumber).ToArray();
+        // A click on the new-row line's name cell, the name, Tab, the number and Return, through
+        // the grid's own mouse and key handling.
+        Action tmpClickNewRowLine = () =>
+        {
+            System.Drawing.Rectangle tmpCell = tmpGrid.GetCellDisplayRectangle(1, tmpGrid.NewRowIndex, false);
+            TestHelper.Call(tmpGrid, "OnMouseDown", new MouseEventArgs(MouseButtons.Left, 1, tmpCell.X + 5, tmpCell.Y + 5, 0));
+            Application.DoEvents();
+        };
+        Action<string, string> tmpAdd = (tmpName, tmpNumber) =>
+        {
+            tmpClickNewRowLine();
+            tmpGrid.EditingControl.Text = tmpName;
+            TestHelper.Call(tmpGrid, "OnKeyDown", new KeyEventArgs(Keys.Tab));
+            tmpGrid.EditingControl.Text = tmpNumber;
+            TestHelper.Call(tmpGrid, "OnKeyDown", new KeyEventArgs(Keys.Return));
+            Application.DoEvents();
+        };
+
+        tmpAdd("Carol", "0944444444");
+        tmpAdd("Dave", "0955555555");
+        Assert.Equal(new[] { "Home/0912345678", "Office/0223456789", "Carol/0944444444", "Dave/0955555555" }, tmpTargets());
+        Assert.Equal(5, tmpGrid.Rows.Count);
+        Assert.Equal(0, tmpGrid.HorizontalScrollingOffset);
+
+        // Into the new-row line and out of the grid, as a click on a button does.
+        tmpClickNewRowLine();
+        TestHelper.Call(tmpGrid, "OnLeave", EventArgs.Empty);
+        Assert.Equal(4, tmpTargets().Length);
+        Assert.Equal(5, tmpGrid.Rows.Count);
+
+        // Into the empty grid's new-row line after Clear all.
+        using (new DialogDriver(DialogResult.OK)) TestHelper.Call(tmpForm, "btnClearAllNotifyTarget_Click", null, EventArgs.Empty);
+        tmpAdd("Zed", "0966666666");
+        Assert.Equal(new[] { "Zed/0966666666" }, tmpTargets());
         tmpForm.Close();
     }
 }

@@ -34,6 +34,20 @@ static class TestHelper
         return tmpSIMCard;
     }
 
+    /// <summary>
+    /// The main window as Program.Main makes and shows it, connected to a fresh sample card.
+    /// </summary>
+    public static frmMain ShownMainFormOnTheSampleCard()
+    {
+        UseSampleCard();
+        Globals.gfrmMain = new frmMain();
+        Globals.gfrmMain.LoadFormObj();
+        Globals.gfrmMain.Show();
+        string tmpMessage;
+        Assert.True(Globals.gfrmMain.mSIMCard.Connect(out tmpMessage), tmpMessage);
+        return Globals.gfrmMain;
+    }
+
     public static object Call(object tmpTarget, string tmpMethod, params object[] tmpArgs)
     {
         return tmpTarget.GetType().GetMethod(tmpMethod, BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance).Invoke(tmpTarget, tmpArgs);
