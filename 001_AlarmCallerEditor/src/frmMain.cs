@@ -1180,8 +1180,9 @@ namespace AlarmCallerEditor
             dgvNotifyTarget.AllowUserToAddRows = true;
             dgvNotifyTarget.BindingContext = new BindingContext();
             dgvNotifyTarget.EditMode = tmpEditMode;
-            if (bsNotifyTarget.IndexOf(tmpCurrent) >= 0)
-                dgvNotifyTarget.CurrentCell = dgvNotifyTarget[tmpCell.X, bsNotifyTarget.IndexOf(tmpCurrent)];
+            int tmpRow = bsNotifyTarget.IndexOf(tmpCurrent);
+            if (tmpRow >= 0)
+                dgvNotifyTarget.CurrentCell = dgvNotifyTarget[tmpCell.X, tmpRow];
         }
 
     }
