@@ -251,10 +251,10 @@ namespace AlarmCallerEditor {
 
         /// <summary>
         /// Reads tmpLength bytes as UTF-16 chars in machine byte order. With an odd tmpLength, the
-        /// last byte ends up in the high half of a char.
+        /// last byte ends up in one half of a last char.
         /// </summary>
         public string GetString(byte[] tmpBytes, int tmpLength) {
-            char[] lChars = new char[tmpLength / 2];
+            char[] lChars = new char[(tmpLength + 1) / 2];
             Buffer.BlockCopy(tmpBytes, 0, lChars, 0, tmpLength);
             return new String(lChars);
         }

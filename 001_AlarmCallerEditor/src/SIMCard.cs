@@ -202,6 +202,11 @@ namespace AlarmCallerEditor
 			{
 				return false;
 			}
+			// A reader that fetches the response itself answers 90 00.
+			else if (0x90 == tmpAPDUResponse.SW1 && 0 == tmpAPDUResponse.SW2)
+			{
+				return true;
+			}
 			else if (0x9F != tmpAPDUResponse.SW1)
 			{
 				return false;
@@ -583,7 +588,7 @@ namespace AlarmCallerEditor
 			tmpAPDUResponse = tmpICard.Transmit(tmpAPDUCommand);
 
 			// Operation succeeded.
-			if (tmpAPDUResponse.SW1 >= 0x90)
+			if (tmpAPDUResponse.SW1 == 0x90 && tmpAPDUResponse.SW2 == 0)
 			{
 				return true;
 			}
@@ -633,7 +638,7 @@ namespace AlarmCallerEditor
 			tmpAPDUResponse = tmpICard.Transmit(tmpAPDUCommand);
 
 			// If operation succeeded.
-			if (tmpAPDUResponse.SW1 >= 0x90)
+			if (tmpAPDUResponse.SW1 == 0x90 && tmpAPDUResponse.SW2 == 0)
 			{
 				return true;
 			}
@@ -676,7 +681,7 @@ namespace AlarmCallerEditor
 
 			APDUCommand tmpAPDUCommand;
 
-			// Instruction 0x26 is Disable CHV. Unlike Enable and Change, success here needs an
+			// Instruction 0x26 is Disable CHV. As with Enable and Change, success here needs an
 			// exact 90 00.
 			tmpAPDUCommand = new APDUCommand(0xA0,
 				0x26, 0x00, tmpCHVNo, tmpPinTextBytesFixedLength8,
@@ -845,6 +850,7 @@ namespace AlarmCallerEditor
 				// and closing the form without setting it counts as a refusal.
 				theForm.LoadFormObj(this, tmpTryCountRemain);
 				theForm.ShowDialog();
+				theForm.Dispose();
 
 				if (!theForm.mIsPINCodeProtectDisabled)
 				{

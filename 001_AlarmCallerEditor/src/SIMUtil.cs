@@ -532,7 +532,8 @@ namespace AlarmCallerEditor
 
             tmpAPDUResponse = null;
             tmpMessage = "";
-            // The IMSI file is 9 bytes: a length byte followed by BCD digits with swapped nibbles.
+            // The IMSI file is 9 bytes: a length byte followed by BCD digits with swapped nibbles,
+            // the first low nibble being the parity and type, not a digit.
             result = APDUUtil.ReadBinary(tmpICard, 0x00, 9, out tmpAPDUResponse, out tmpMessage);
             if (!result)
             {
@@ -540,9 +541,10 @@ namespace AlarmCallerEditor
                 tmpAPDUResponse = tmpAPDUResponse;
                 return false;
             }
-            // The response holds the 9 bytes read from the IMSI file, which are turned into text
-            // as BCD nibbles.
-            tmpIMSIText = APDUUtil.BCDNibbleToText(tmpAPDUResponse.Data, 0, 9);
+            // The 8 bytes after the length byte are turned into text as BCD nibbles, and the
+            // parity nibble in front is dropped.
+            tmpIMSIText = APDUUtil.BCDNibbleToText(tmpAPDUResponse.Data, 1, 8) ?? "";
+            if (tmpIMSIText.Length > 0) tmpIMSIText = tmpIMSIText.Substring(1);
             return true;
         }
 
@@ -778,12 +780,12 @@ namespace AlarmCallerEditor
                     // number's length byte; any alpha identifier comes before it.
                     tmpDialingNumberLengthIndicatorOffset = aAPDUResponse.Data.Length - 14;
                     DialingNumberLengthIndicator = aAPDUResponse.Data[tmpDialingNumberLengthIndicatorOffset + 1 - 1];
-                    if (DialingNumberLengthIndicator > 0)
+                    if (DialingNumberLengthIndicator > 0 && DialingNumberLengthIndicator != 0xFF)
                     {
                         // The digits start two bytes past the length byte, after the
                         // type-of-number byte. Example: record length 28 gives a length byte at 14
-                        // and digits from 16. A length byte of 0 marks an unused record and is
-                        // skipped.
+                        // and digits from 16. A length byte of 0 or 0xFF marks an unused record and
+                        // is skipped.
                         tmpDialingNumber = APDUUtil.BCDNibbleToText(aAPDUResponse.Data, (tmpDialingNumberLengthIndicatorOffset + 3 - 1), 10);
                         IsFound = true;
                         break;
@@ -897,7 +899,7 @@ namespace AlarmCallerEditor
             aAPDUResponse = null;
             ErrorMessage = "";
             result = APDUUtil.ReadBinary(tmpICard, 0x00, 9, out aAPDUResponse, out ErrorMessage);
-            if (!result)
+            if (!result && aAPDUResponse != null)
             {
                 // Reading the IMSI needs CHV1 once it is enabled, so a refused read with 98 04 is
                 // taken to mean PIN protection is on. Any other failure, and a successful read,
@@ -910,6 +912,7 @@ namespace AlarmCallerEditor
                 {
                     ErrorMessage = string.Format("IsPinEnabled: ReadIMSIFile() unexpected result code[{0},{1}]. ", aAPDUResponse.SW1.ToString("x"), aAPDUResponse.SW2.ToString("x"));
                     System.Console.WriteLine(ErrorMessage);
+                    tmpErrorMessage = ErrorMessage;
                 }
             }
             return false; // 保護未啟用
@@ -930,6 +933,7 @@ namespace AlarmCallerEditor
             if (!APDUUtil.Status(tmpICard, out aAPDUResponse, out tmpMessage))
             {
                 MessageBox.Show("GetPINRemainingTryCount failed!\n" + tmpMessage);
+                tmpErrorMessage = "SIMUtil.GetPINRemainingTryCount() failed: Call APDUUtil.Status command failed!\n" + tmpMessage;
                 return false;
             }
             tmpErrorMessage = null;
@@ -1258,7 +1262,8 @@ namespace AlarmCallerEditor
                     (tmpSourceBytes[DataIndex] == 0x0d) ||  //
                     ((tmpSourceBytes[DataIndex] >= 0x20) && (tmpSourceBytes[DataIndex] <= 0x23)) || // ' ' ~ '#'
                     ((tmpSourceBytes[DataIndex] >= 0x25) && (tmpSourceBytes[DataIndex] <= 0x3f)) ||// '%' ~ '?'
-                    ((tmpSourceBytes[DataIndex] >= 0x41) && (tmpSourceBytes[DataIndex] <= 0x7a)) // 'A' ~ 'z' 
+                    ((tmpSourceBytes[DataIndex] >= 0x41) && (tmpSourceBytes[DataIndex] <= 0x5a)) || // 'A' ~ 'Z'
+                    ((tmpSourceBytes[DataIndex] >= 0x61) && (tmpSourceBytes[DataIndex] <= 0x7a)) // 'a' ~ 'z'
                    )
                    )
                 {
@@ -1353,6 +1358,12 @@ namespace AlarmCallerEditor
                         //	+ 'ü'	0x7e	126	LATIN SMALL LETTER U WITH DIAERESIS
                         //	+ 'à'	0x7F	127	LATIN SMALL LETTER A WITH GRAVE
                         case 0x24: ResultBytes.Add(0xa4); break; //  36  ‘¤’ 
+                        case 0x5b: ResultBytes.Add(0xc4); break; //  91  ‘Ä’ 
+                        case 0x5c: ResultBytes.Add(0xd6); break; //  92  ‘Ö’ 
+                        case 0x5d: ResultBytes.Add(0xd1); break; //  93  ‘Ñ’ 
+                        case 0x5e: ResultBytes.Add(0xdc); break; //  94  ‘Ü’ 
+                        case 0x5f: ResultBytes.Add(0xa7); break; //  95  ‘§’ 
+                        case 0x60: ResultBytes.Add(0xbf); break; //  96  ‘¿’ 
                         case 0x40: ResultBytes.Add(0xa1); break; //  64  ‘¡’ 
                         case 0x7B: ResultBytes.Add(0xe4); break; // 123  ‘ä’ 
                         case 0x7c: ResultBytes.Add(0xf6); break; // 124  ‘ö’ 
@@ -1391,7 +1402,8 @@ namespace AlarmCallerEditor
                     (tmpSourceBytes[DataIndex] == 0x0d) ||  //
                     ((tmpSourceBytes[DataIndex] >= 0x20) && (tmpSourceBytes[DataIndex] <= 0x23)) || // ' ' ~ '#'
                     ((tmpSourceBytes[DataIndex] >= 0x25) && (tmpSourceBytes[DataIndex] <= 0x3f)) ||// '%' ~ '?'
-                    ((tmpSourceBytes[DataIndex] >= 0x41) && (tmpSourceBytes[DataIndex] <= 0x7a)) // 'A' ~ 'z'
+                    ((tmpSourceBytes[DataIndex] >= 0x41) && (tmpSourceBytes[DataIndex] <= 0x5a)) || // 'A' ~ 'Z'
+                    ((tmpSourceBytes[DataIndex] >= 0x61) && (tmpSourceBytes[DataIndex] <= 0x7a)) // 'a' ~ 'z'
                    )
                    )
                 {
@@ -1471,6 +1483,12 @@ namespace AlarmCallerEditor
                         //	+ 'ü'	0x7e	126	LATIN SMALL LETTER U WITH DIAERESIS
                         //	+ 'à'	0x7F	127	LATIN SMALL LETTER A WITH GRAVE
                         case 0xa4: ResultBytes.Add(0x24); break; //  36 ‘¤’ 
+                        case 0xc4: ResultBytes.Add(0x5b); break; //  91 ‘Ä’ 
+                        case 0xd6: ResultBytes.Add(0x5c); break; //  92 ‘Ö’ 
+                        case 0xd1: ResultBytes.Add(0x5d); break; //  93 ‘Ñ’ 
+                        case 0xdc: ResultBytes.Add(0x5e); break; //  94 ‘Ü’ 
+                        case 0xa7: ResultBytes.Add(0x5f); break; //  95 ‘§’ 
+                        case 0xbf: ResultBytes.Add(0x60); break; //  96 ‘¿’ 
                         case 0xa1: ResultBytes.Add(0x40); break; //  64 ‘¡’ 
                         case 0xe4: ResultBytes.Add(0x7b); break; // 123 ‘ä’ 
                         case 0xf6: ResultBytes.Add(0x7c); break; // 124 ‘ö’ 

@@ -214,23 +214,25 @@ namespace AlarmCallerEditor
                 while (tmpbLoop_1)
                 {
                  
-                    frmPINCode tmpfrmPINCode = new frmPINCode();
-                    tmpfrmPINCode.LoadFormObj(frmMainResx.strEnterPINCode, tmpTip);
-                    tmpfrmPINCode.ShowDialog();
-                    if (!tmpfrmPINCode.mOK)
-                        return false;
-                    
-                    tmpN = "";
-                    tmpOK = SIMUtil.VerifyCHV(tmpICard, 1, tmpfrmPINCode.PINCode, out tmpN);
-                    if (tmpOK)
+                    using (frmPINCode tmpfrmPINCode = new frmPINCode())
                     {
-                        tmpbLoop_1 = false;
-                        // Leaving the inner loop goes back round the outer loop, which reads the
-                        // IMSI again with the PIN now verified.
-                        continue;  
-                    }
+                        tmpfrmPINCode.LoadFormObj(frmMainResx.strEnterPINCode, tmpTip);
+                        tmpfrmPINCode.ShowDialog();
+                        if (!tmpfrmPINCode.mOK)
+                            return false;
+                    
+                        tmpN = "";
+                        tmpOK = SIMUtil.VerifyCHV(tmpICard, 1, tmpfrmPINCode.PINCode, out tmpN);
+                        if (tmpOK)
+                        {
+                            tmpbLoop_1 = false;
+                            // Leaving the inner loop goes back round the outer loop, which reads the
+                            // IMSI again with the PIN now verified.
+                            continue;  
+                        }
 
-                    tmpTip = frmMainResx.strPINCodeError;
+                        tmpTip = frmMainResx.strPINCodeError;
+                    }
                 }   
                
             } 
@@ -735,8 +737,8 @@ namespace AlarmCallerEditor
                     tmpS = tmpS.Trim();
                     if (tmpS == null || tmpS.Length <= 0)
                         continue;
-                    // Fields are split at every comma before the quotes are removed.
-                    string[] tmpItemAry = tmpS.Split(',');
+                    // Fields are split at the commas outside quotes before the quotes are removed.
+                    string[] tmpItemAry = System.Text.RegularExpressions.Regex.Split(tmpS, ",(?=(?:[^\"]*\"[^\"]*\")*[^\"]*$)");
 
 
 
@@ -759,8 +761,7 @@ namespace AlarmCallerEditor
                         int tmpID;
                         // The zone number counts from 1; "Zone3", for example, goes to array index
                         // 2.
-                        tmpID = Convert.ToInt32(tmpZone);
-                        if (tmpID < 1 || tmpID > Environ.envMaxAlarmZone)
+                        if (!int.TryParse(tmpZone, out tmpID) || tmpID < 1 || tmpID > Environ.envMaxAlarmZone)
                         {
                             tmpsbErrorLine.Append(tmpS + "\n");
                             continue;

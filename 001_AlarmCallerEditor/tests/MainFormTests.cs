@@ -26,14 +26,14 @@ public class MainFormTests
     {
         string tmpPath = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".almc");
         frmMain tmpForm = TestHelper.NewMainForm(new NotifyTarget("V3Home", "0912345678"), new NotifyTarget("Office", "0223456789"));
-        tmpForm.mSMSAlarmCallerCfg.mAlarmZones[0].AlarmSMSText = "Door open";
+        tmpForm.mSMSAlarmCallerCfg.mAlarmZones[0].AlarmSMSText = "Door open, back";
         tmpForm.mSMSAlarmCallerCfg.mAlarmZones[7].ResetSMSText = "後門已關閉";
         using (DialogDriver tmpDriver = new DialogDriver())
         {
             tmpForm.SaveToFile(tmpPath);
             Assert.Contains(tmpPath, tmpDriver.Messages.Single());
         }
-        File.AppendAllText(tmpPath, "\"Zone9\",\"x\",\"y\"\n\"OnlyOneField\"\n");
+        File.AppendAllText(tmpPath, "\"Zone9\",\"x\",\"y\"\n\"OnlyOneField\"\n\"ZoneX\",\"z\"\n");
 
         frmMain tmpLoaded = TestHelper.NewMainForm();
         tmpLoaded.Show();
@@ -42,9 +42,10 @@ public class MainFormTests
             tmpLoaded.LoadFromFile(tmpPath);
             Assert.Contains("Zone9", tmpDriver.Messages[0]);
             Assert.Contains("OnlyOneField", tmpDriver.Messages[0]);
+            Assert.Contains("ZoneX", tmpDriver.Messages[0]);
         }
         AlarmCallerEditorCfg tmpCfg = tmpLoaded.mSMSAlarmCallerCfg;
-        Assert.Equal("Door open", tmpCfg.mAlarmZones[0].AlarmSMSText);
+        Assert.Equal("Door open, back", tmpCfg.mAlarmZones[0].AlarmSMSText);
         Assert.Equal("後門已關閉", tmpCfg.mAlarmZones[7].ResetSMSText);
         Assert.Equal(2, tmpCfg.mNotifyTargets.Count);
         Assert.True(tmpCfg.mNotifyTargets[0].mbByVoice);

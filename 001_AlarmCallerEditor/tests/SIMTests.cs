@@ -45,6 +45,27 @@ public class SIMTests
         Assert.False(SIMUtil.WriteADNFile(tmpCard, tmpEntries, out tmpMessage));
     }
 
+    /// <summary>
+    /// A reader that fetches the card's response itself: every command answers 90 00.
+    /// </summary>
+    class ReaderFetchingTheResponse : ICard
+    {
+        public string[] ListReaders() { return new[] { "reader" }; }
+        public void Connect(string tmpReader, SHARE tmpShare, PROTOCOL tmpProtocol) { }
+        public APDUResponse Transmit(APDUCommand tmpCommand) { return new APDUResponse(null, 0x90, 0x00); }
+    }
+
+    [Fact]
+    public void SelectSucceedsWhetherTheProgramOrTheReaderFetchesTheResponse()
+    {
+        TestHelper.UseSampleCard();
+        APDUResponse tmpSelect, tmpGetResponse;
+        string tmpMessage;
+        Assert.True(APDUUtil.SelectAndGetResponse(TestHelper.ConnectedCard().ICard, APDUUtil.FileIDForTELCOM, out tmpSelect, out tmpGetResponse, out tmpMessage), tmpMessage);
+        Assert.Equal(0x7F, tmpGetResponse.Data[4]);
+        Assert.True(APDUUtil.SelectAndGetResponse(new ReaderFetchingTheResponse(), APDUUtil.FileIDForTELCOM, out tmpSelect, out tmpGetResponse, out tmpMessage), tmpMessage);
+    }
+
     [Fact]
     public void WrongPINCostsATryAndTheRightOneDisablesProtection()
     {
@@ -59,11 +80,13 @@ public class SIMTests
         Assert.True(SIMUtil.VerifyCHV(tmpCard, 1, "1234", out tmpMessage), tmpMessage);
         SIMUtil.GetPINRemainingTryCount(tmpCard, out tmpTries, out tmpMessage);
         Assert.Equal(3, tmpTries);
+        Assert.False(SIMUtil.ChangeCHV(tmpCard, 1, "0000", "5678", out tmpMessage));
 
         APDUResponse tmpResponse;
         Assert.False(APDUUtil.DisableCHV(tmpCard, 1, "4321", out tmpResponse, out tmpMessage));
         Assert.True(APDUUtil.DisableCHV(tmpCard, 1, "1234", out tmpResponse, out tmpMessage));
         Assert.Contains("CHV1 1234 disabled 3", File.ReadAllText(tmpPath));
+        Assert.False(APDUUtil.EnableCHV(tmpCard, 1, "4321", out tmpResponse, out tmpMessage));
         Assert.False(SIMUtil.IsPINEnabled(TestHelper.ConnectedCard().ICard, out tmpMessage));
     }
 

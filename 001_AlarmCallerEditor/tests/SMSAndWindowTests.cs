@@ -22,6 +22,9 @@ public class SMSAndWindowTests
     {
         Assert.Equal("A3Door open", RoundTrip("A3Door open"));
         Assert.Equal("R1 {price} @ 5$ [ok]", RoundTrip("R1 {price} @ 5$ [ok]"));
+        byte[] tmpSeptets;
+        SIMUtil.ASCIIToGSMBytes(new[] { (byte)'[', (byte)'_', (byte)'a' }, out tmpSeptets);
+        Assert.Equal(new byte[] { 0x1B, 0x3C, 0x11, 0x61 }, tmpSeptets);
         string tmpChinese = string.Concat(Enumerable.Repeat("警報區門已開啟", 10));
         Assert.Equal(tmpChinese, RoundTrip(tmpChinese));
         string tmpLongest = new string('x', 160);
@@ -122,9 +125,16 @@ public class SMSAndWindowTests
         TestHelper.UseSampleCard();
         frmSIMCardInformation tmpWindow = new frmSIMCardInformation();
         tmpWindow.LoadFormObj(TestHelper.ConnectedCard());
-        Assert.Contains("466920123456789", TestHelper.Field<TextBox>(tmpWindow, "txtIMSI").Text);
+        Assert.Equal("466920123456789", TestHelper.Field<TextBox>(tmpWindow, "txtIMSI").Text);
         Assert.Equal("0912000111", TestHelper.Field<TextBox>(tmpWindow, "txtDialingNumber").Text);
         Assert.Equal("886935874443", TestHelper.Field<TextBox>(tmpWindow, "txtServiceCenter").Text);
+
+        // An unused, all-FF record before the card's own number is skipped.
+        string tmpPath = TestHelper.UseSampleCard();
+        File.WriteAllText(tmpPath, File.ReadAllText(tmpPath).Replace("[7F10/6F40 records CHV1]\n", "[7F10/6F40 records CHV1]\n" + string.Join(" ", Enumerable.Repeat("FF", 28)) + "\n"));
+        string tmpNumber, tmpMessage;
+        Assert.True(SIMUtil.ReadDialingNumberInMSISDNFile(TestHelper.ConnectedCard().ICard, out tmpNumber, out tmpMessage), tmpMessage);
+        Assert.Equal("0912000111", tmpNumber);
     }
 
     [Fact]
