@@ -87,7 +87,7 @@ Public Class HiFtpClient
         If VBUtil.IsEmpty(resp) Then Return Nothing
         lineSeparator = Space(0)
         If resp.Contains(ControlChars.Cr & ControlChars.CrLf) Then
-            lineSeparator = ControlChars.CrLf & ControlChars.CrLf
+            lineSeparator = ControlChars.Cr & ControlChars.CrLf
         ElseIf resp.Contains(ControlChars.CrLf) Then
             lineSeparator = ControlChars.CrLf
         ElseIf resp.Contains(ControlChars.Lf) Then
@@ -98,7 +98,7 @@ Public Class HiFtpClient
         ' A reply with no line break at all, such as a single name without a terminator, gives
         ' Nothing rather than a one-item list.
         If lineSeparator.Length = 0 Then Return Nothing
-        resp = resp.Trim({CType(lineSeparator, Char)})
+        resp = resp.Trim(lineSeparator.ToCharArray())
 
         Dim nameArray As String() = Split(resp, lineSeparator)
         directorylist.AddRange(nameArray)
@@ -163,6 +163,7 @@ Public Class HiFtpClient
             myRequestStream = myFtpWebRequest.GetRequestStream()
         Catch ex As Exception
             MsgBox("HiFtpClient.UploadFile() failed!" & vbCrLf & "TargetURI=" & myTargetURI & vbCrLf & ex.Message)
+            myFileStream.Close()
             Return False
         End Try
 
@@ -173,7 +174,11 @@ Public Class HiFtpClient
             Loop While length >= 2048
             myRequestStream.Close()
         Catch ex As Exception
-            ' Ignore
+            ' A failed write or a refused transfer ends the upload; the request is aborted so its
+            ' data connection is released.
+            myFtpWebRequest.Abort()
+            MsgBox("HiFtpClient.UploadFile() failed!" & vbCrLf & "TargetURI=" & myTargetURI & vbCrLf & ex.Message)
+            Return False
         Finally
             myFileStream.Close()
         End Try
@@ -225,7 +230,13 @@ Public Class HiFtpClient
         End Try
 
         Dim myFileInfo As FileInfo = New FileInfo(TargetFilePath)
-        Dim strmFile As Stream = myFileInfo.Create()
+        Dim strmFile As Stream
+        Try
+            strmFile = myFileInfo.Create()
+        Catch
+            myFtpWebResponse.Close()
+            Throw
+        End Try
         Dim myBuffer(2047) As Byte
         Dim readCount As Integer
         Try
@@ -238,12 +249,14 @@ Public Class HiFtpClient
         Catch ex As Exception
             strmFile.Close()
             ' On a failed transfer the partly written local file is removed so no truncated copy
-            ' is left behind.
+            ' is left behind, and the download reports failure.
             myFileInfo.Delete()
+            MsgBox("Error: HiFtpClient.DownloadFile() Failed!" & vbCrLf & "SourceUri=" & mySourceURI & vbCrLf & ex.Message)
+            Return False
         Finally
             myResponseStream.Close()
+            myFtpWebResponse.Close()
         End Try
-        myFtpWebResponse.Close()
         Return True
     End Function
 
@@ -457,7 +470,7 @@ Public Class HiFtpClient
             myFtpWebRequest = FtpWebRequest.Create(URI)
         Catch ex As Exception
             MsgBox("HiFtpClient.GetRequest Failed!" & vbCrLf & "URI=" & URI & vbCrLf & ex.Message)
-            Return Nothing
+            Throw
         End Try
 
         With myFtpWebRequest
@@ -515,12 +528,16 @@ Public Class HiFtpClient
         ' Server errors surface here as a WebException and are not caught, so each caller decides
         ' whether to show, swallow or rethrow them.
         myFtpWebResponse = FtpWebRequest.GetResponse()
-        Dim myResponseStream As Stream = myFtpWebResponse.GetResponseStream
-        Dim myStreamReader As StreamReader = New StreamReader(myResponseStream)
-        resp = myStreamReader.ReadToEnd()
-        myStreamReader.Close()
-        myResponseStream.Close()
-        myFtpWebResponse.Close()
+        Try
+            Dim myResponseStream As Stream = myFtpWebResponse.GetResponseStream
+            Dim myStreamReader As StreamReader = New StreamReader(myResponseStream)
+            resp = myStreamReader.ReadToEnd()
+            myStreamReader.Close()
+            myResponseStream.Close()
+        Finally
+            ' Closing the response also releases its stream when the read failed.
+            myFtpWebResponse.Close()
+        End Try
         Return resp
     End Function
 

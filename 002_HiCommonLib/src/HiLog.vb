@@ -73,11 +73,11 @@ Public Class HiLog
 
         Select Case mLogUnitInAFile
             Case LogUnitInAFile.Ever
-                tmpFolderPath = mFolderPath
+                tmpFolderPath = If(mFolderPath, "")
                 tmpFileName = mFileName
 
             Case LogUnitInAFile.Year
-                tmpFolderPath = mFolderPath
+                tmpFolderPath = If(mFolderPath, "")
                 tmpFileName = tmpYear & "_" & mFileName
 
             Case LogUnitInAFile.Monthly

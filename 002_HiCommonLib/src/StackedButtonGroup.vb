@@ -40,23 +40,19 @@ Public Class StackedButtonGroup
 
     ''' <summary>
     ''' Closes the open group first. If its selected item refuses to unselect, nothing changes and
-    ''' that group stays open.
+    ''' that group stays open. A group with no item throws before anything changes.
     ''' </summary>
     Public Sub OpenMe()
         If IsOpen Then Exit Sub
+        If mStackedButtonItems Is Nothing OrElse mStackedButtonItems.Count = 0 Then Throw New Exception("StackedButtonGroup.OpenMe:  No StackedBbuttonItem!")
         If mucStackedButtonMenu.mCurrentOpenStackedButtonGroup IsNot Nothing Then
             If Not mucStackedButtonMenu.mCurrentOpenStackedButtonGroup.CloseMe Then
                 Exit Sub
             End If
         End If
         mucStackedButtonMenu.mCurrentOpenStackedButtonGroup = Me
-        If mStackedButtonItems IsNot Nothing AndAlso mStackedButtonItems.Count > 0 Then
-            Dim tmpStackedButtonItem As StackedButtonItem = mStackedButtonItems(0)
-            tmpStackedButtonItem.SelectMe()
-        Else
-            ' Thrown after this group is already marked open and the previous group closed.
-            Throw New Exception("StackedButtonGroup.OpenMe:  No StackedBbuttonItem!")
-        End If
+        Dim tmpStackedButtonItem As StackedButtonItem = mStackedButtonItems(0)
+        tmpStackedButtonItem.SelectMe()
 
         If mucStackedButtonMenu.mAnimationEnable Then
             mucStackedButtonMenu.StartAnimation(True)
@@ -134,7 +130,9 @@ Public Class StackedButtonGroup
         If Not mRectCaption.IsEmpty Then
             tmpGraphics.FillRectangle(mucStackedButtonMenu.mGroupCaptionBackBrush, mRectCaption)
             If mucStackedButtonMenu.GroupCaptionFrameVisible Then
-                tmpGraphics.DrawRectangle(New Pen(mucStackedButtonMenu.mGroupCaptionFrameBrush, 1), mRectCaption)
+                Using tmpPen As New Pen(mucStackedButtonMenu.mGroupCaptionFrameBrush, 1)
+                    tmpGraphics.DrawRectangle(tmpPen, mRectCaption)
+                End Using
             End If
 
             If Not mRectCaptionImage.IsEmpty Then
@@ -143,7 +141,7 @@ Public Class StackedButtonGroup
             End If
 
             If Not mRectCaptionText.IsEmpty Then
-                HiGraphicsUtil.DrawStringInRect(tmpGraphics, mRectCaptionText, ContentAlignment.MiddleLeft, mText, mucStackedButtonMenu.Font, New SolidBrush(mucStackedButtonMenu.ForeColor), True)
+                HiGraphicsUtil.DrawStringInRect(tmpGraphics, mRectCaptionText, ContentAlignment.MiddleLeft, mText, mucStackedButtonMenu.Font, mucStackedButtonMenu.mForeBrush, True)
             End If
         End If
 
@@ -170,7 +168,9 @@ Public Class StackedButtonGroup
 
         tmpGraphics.FillRectangle(mucStackedButtonMenu.mGroupContentBackBrush, mRectContent)
         If mucStackedButtonMenu.GroupContentFrameVisible Then
-            tmpGraphics.DrawRectangle(New Pen(mucStackedButtonMenu.mGroupContentFrameBrush, 1), mRectContent)
+            Using tmpPen As New Pen(mucStackedButtonMenu.mGroupContentFrameBrush, 1)
+                tmpGraphics.DrawRectangle(tmpPen, mRectContent)
+            End Using
         End If
 
         For Each tmpitem As StackedButtonItem In mStackedButtonItems

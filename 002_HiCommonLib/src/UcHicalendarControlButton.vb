@@ -38,6 +38,8 @@ Public Class ucHiCalendarControlButton
             End If
         End Get
         Set(value As Boolean)
+            ' After ClosecalendarBox there is no window left to show or hide.
+            If mfrmCalendarBox Is Nothing Then Return
             If value = True Then
                 mfrmCalendarBox.Show()
             Else
@@ -382,9 +384,11 @@ Public Class ucHiCalendarControlButton
 
     Sub ClosecalendarBox()
 
-        ' The window is hidden before the reference is dropped, since once the field is Nothing
-        ' this control can no longer hide it.
+        ' The window is hidden and disposed before the reference is dropped, and the switch button,
+        ' which still holds the window, is turned off.
         IsCalendarBoxVisible = False
+        If mfrmCalendarBox IsNot Nothing Then mfrmCalendarBox.Dispose()
+        UcFormControlSwitchButton.ButtonEnabled = False
         mfrmCalendarBox = Nothing
     End Sub
 

@@ -287,7 +287,9 @@ Public Class frmHiCalendarBox
     End Sub
     Public Sub Draw()
         ' Draws at once on a new Graphics for the control, without waiting for a Paint message.
-        UcHicalendarBox.Draw(UcHicalendarBox.CreateGraphics())
+        Using tmpGraphics As Graphics = UcHicalendarBox.CreateGraphics()
+            UcHicalendarBox.Draw(tmpGraphics)
+        End Using
     End Sub
     Public Sub SetFormLocationByBoundControl(ByVal tmpBoundControl As Control)
         Dim tmpFormTopLeft As Point

@@ -13,8 +13,9 @@ Public Class frmPool
     End Sub
 
     Private Sub frmPool_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        ' Closing is always cancelled and the window only hidden, so the same instance stays alive
-        ' for the next Show.
+        ' Closing by the user is cancelled and the window only hidden, so the same instance stays
+        ' alive for the next Show; an application exit, shutdown or owner close goes through.
+        If e.CloseReason <> CloseReason.UserClosing Then Return
         e.Cancel = True
         Me.Hide()
     End Sub

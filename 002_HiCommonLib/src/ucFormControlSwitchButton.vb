@@ -201,10 +201,11 @@ Public Class ucFormControlSwitchButton
 
    ''' <summary>
    ''' OnFormDeactivate is raised even when HideForm returned early because the form was already
-   ''' hidden.
+   ''' hidden. A press on this button deactivates the form too; the form is then left for the
+   ''' button's click to hide.
    ''' </summary>
    Public Sub FormDeactivate(ByVal sender As Object, ByVal e As System.EventArgs)
-      HideForm()
+      If Not (Control.MouseButtons = MouseButtons.Left AndAlso btnFormControlSwitch.RectangleToScreen(btnFormControlSwitch.ClientRectangle).Contains(Control.MousePosition)) Then HideForm()
       RaiseEvent OnFormDeactivate()
    End Sub
 

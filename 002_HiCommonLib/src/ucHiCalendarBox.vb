@@ -696,6 +696,7 @@ Public Class ucHiCalendarBox
                 lblMessage.Text = .mDate
             End With
         End If
+        tmpGraphics.Dispose()
     End Sub
     Public Sub ClearCursorOnCell()
         Dim tmpGraphics As Graphics = PanelBody.CreateGraphics
@@ -711,6 +712,7 @@ Public Class ucHiCalendarBox
                 .mHiCalendarMonthGrid.DrawFrame(tmpGraphics)
             End With
         End If
+        tmpGraphics.Dispose()
 
         lblMessage.Text = Space(0)
     End Sub
@@ -753,9 +755,11 @@ Public Class ucHiCalendarBox
             Dim CellsToBeRedraw(mSelectedCells.Count - 1) As HiCalendarMonthCell
             mSelectedCells.CopyTo(CellsToBeRedraw)
             mSelectedCells.Clear()
-            For Each mCell As HiCalendarMonthCell In CellsToBeRedraw
-                mCell.Draw(PanelBody.CreateGraphics)
-            Next
+            Using tmpGraphics As Graphics = PanelBody.CreateGraphics
+                For Each mCell As HiCalendarMonthCell In CellsToBeRedraw
+                    mCell.Draw(tmpGraphics)
+                Next
+            End Using
         End If
         mLastSelectedCell = Nothing
     End Sub
@@ -771,7 +775,7 @@ Public Class ucHiCalendarBox
                 mSelectedDates.Add(tmpDateValue)
             End If
         Else
-            mSelectedDates.Clear()
+            SelectionClear()
             mSelectedDates.Add(tmpDateValue)
         End If
         ' Sorting keeps SelectedDates in ascending order whatever order dates were added in.
@@ -918,6 +922,7 @@ Public Class ucHiCalendarBox
         LayoutFormObj()
         Dim gr As Graphics = PanelBody.CreateGraphics
         Draw(gr)
+        gr.Dispose()
     End Sub
 
     Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNext.Click
@@ -930,11 +935,11 @@ Public Class ucHiCalendarBox
         LayoutFormObj()
         Dim gr As Graphics = PanelBody.CreateGraphics
         Draw(gr)
+        gr.Dispose()
     End Sub
     Private Sub ucHiCalendarBox_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        ' Load replaces any view date set before the control was first shown, but mbLoadFormObjOK
-        ' stays False until LoadFormObj runs.
-        mUserRequestViewDate = Now()
+        ' Load shows today unless LoadFormObj has already set the view date.
+        If Not mbLoadFormObjOK Then mUserRequestViewDate = Now()
     End Sub
     Private Sub ucHicalendarBox_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         ' A resize only relays out and redraws the existing grids. It does not rebuild them.

@@ -64,6 +64,7 @@ Public Class HiListViewSupportCommandConverter
     Inherits ExpandableObjectConverter
 
     Public Overrides Function CanConvertFrom(context As ITypeDescriptorContext, sourceType As System.Type) As Boolean
+        If sourceType Is GetType(String) Then Return True
         Return MyBase.CanConvertFrom(context, sourceType)
     End Function
 
@@ -76,6 +77,7 @@ Public Class HiListViewSupportCommandConverter
     End Function
 
     Public Overrides Function ConvertTo(context As ITypeDescriptorContext, culture As System.Globalization.CultureInfo, value As Object, destinationType As System.Type) As Object
+        If destinationType Is GetType(HiListViewSupportCommand) AndAlso TypeOf (value) Is HiListViewSupportCommand Then Return value
         If destinationType Is GetType(String) AndAlso TypeOf (value) Is HiListViewSupportCommand Then
             Dim tmpHiListViewSupportCommand As HiListViewSupportCommand
             tmpHiListViewSupportCommand = DirectCast(value, HiListViewSupportCommand)

@@ -15,5 +15,7 @@ Public Class ucLineV
         Dim tmpPen1 As New Pen(System.Drawing.Color.White)
         G.DrawLine(tmpPen, myRec.Left, myRec.Top, myRec.Left, myRec.Bottom)
         G.DrawLine(tmpPen1, myRec.Left + 1, myRec.Top, myRec.Left + 1, myRec.Bottom)
+        tmpPen.Dispose()
+        tmpPen1.Dispose()
     End Sub
 End Class

@@ -42,7 +42,9 @@ Public Class StackedButtonItem
 			If (tmpUnselect = False) Then Exit Sub
 		End If
 		StackedButtonMenu.mSelectedStackedButtonItem = Me
-		StackedButtonMenu.Draw(StackedButtonMenu.CreateGraphics)
+		Using tmpGraphics As Graphics = StackedButtonMenu.CreateGraphics
+			StackedButtonMenu.Draw(tmpGraphics)
+		End Using
 
 		If (Me.mClient IsNot Nothing) Then
 			Dim tmpClient = Me.mClient
@@ -80,7 +82,7 @@ Public Class StackedButtonItem
 		End If
 		If (mRectText.IsEmpty = False) Then
 			' The text uses the control's Font and ForeColor, not ForeFont.
-			HiGraphicsUtil.DrawStringInRect(tmpGraphics, Me.mRectText, ContentAlignment.MiddleLeft, Me.mText, StackedButtonMenu.Font, New SolidBrush(StackedButtonMenu.ForeColor), True)
+			HiGraphicsUtil.DrawStringInRect(tmpGraphics, Me.mRectText, ContentAlignment.MiddleLeft, Me.mText, StackedButtonMenu.Font, StackedButtonMenu.mForeBrush, True)
 		End If
 	End Sub
 End Class
@@ -324,6 +326,7 @@ Partial Public Class ucStackedButtonMenu
 	End Sub
 	Public Sub DrawWithAnimation(ByVal tmpGraphics As Graphics)
 		' Groups are laid out again on every frame, in order, up to the first open group.
+		tmpGraphics.Clear(BackColor)
 		Dim top = mRectContent.Y
 		Dim tmpOpenIndex As Integer = -1
 		For i = 0 To mStackedButtonGroups.Count - 1
@@ -393,6 +396,10 @@ Partial Public Class ucStackedButtonMenu
 			' again before it ends.
 			Application.DoEvents()
 		Loop
+		tmpGraphics.Dispose()
+		' Back to plain painting, with every group laid out at its full size.
+		mAnimationState = HiCommonLib.AnimationState.None
+		LayoutFormObj()
 	End Sub
 
 	Private Sub ucStackedButtonMenu_Click(sender As Object, e As EventArgs) Handles Me.Click

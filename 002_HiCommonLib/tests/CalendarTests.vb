@@ -41,6 +41,8 @@ Public Class CalendarTests
         tmpBox.GetCellByDate(New Date(2024, 2, 11)).SelectMe(False)
         Assert.Equal(New List(Of Date) From {New Date(2024, 2, 11)}, tmpBox.SelectedDates)
         Assert.Single(tmpBox.mSelectedCells)
+        tmpBox.SelectionAddDate(New Date(2024, 2, 12))
+        Assert.Same(tmpBox.GetCellByDate(New Date(2024, 2, 12)), tmpBox.mSelectedCells.Single)
 
         tmpBox.MultiSelect = True
         tmpBox.GetCellByDate(New Date(2024, 2, 10)).SelectMe(False)
@@ -58,6 +60,9 @@ Public Class CalendarTests
     <Fact>
     Public Sub PagingMovesTheViewByAMonthOrAYear()
         Dim tmpBox As ucHiCalendarBox = LoadedBox(New Date(2024, 12, 15))
+        Dim tmpForm As New Form
+        tmpForm.Controls.Add(tmpBox)
+        tmpForm.Show()
         CallHandler(tmpBox, "btnNext_Click")
         Assert.Equal(New Date(2025, 1, 1), tmpBox.mViewStartMonth.Date)
 
@@ -66,6 +71,7 @@ Public Class CalendarTests
         Assert.Equal(12, tmpBox.mMonthGrids(11).mViewMonth.Month)
         CallHandler(tmpBox, "btnPrevious_Click")
         Assert.Equal(New Date(2024, 1, 1), tmpBox.mViewStartMonth.Date)
+        tmpForm.Close()
     End Sub
 
     <Fact>

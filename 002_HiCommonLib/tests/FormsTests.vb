@@ -82,6 +82,14 @@ Public Class FormsTests
         Assert.True(tmpGroups(1).IsOpen)
         Assert.Same(tmpGroups(1).mStackedButtonItems(0), tmpMenu.SelectedStackedButtonItem)
         Assert.Equal(1, tmpClients(0).mOpens)
+
+        ' A group with no item cannot be opened and leaves the menu as it was.
+        tmpClients(2).mbRefuseClose = False
+        Dim tmpEmpty As StackedButtonGroup = tmpMenu.CreateStackedButtonGroup("Empty", "")
+        Assert.ThrowsAny(Of Exception)(Sub() tmpEmpty.OpenMe())
+        Assert.True(tmpGroups(1).IsOpen)
+        tmpGroups(0).OpenMe()
+        Assert.Same(tmpGroups(0).mStackedButtonItems(0), tmpMenu.SelectedStackedButtonItem)
     End Sub
 
     <Fact>
@@ -110,6 +118,9 @@ Public Class FormsTests
         tmpPool.Close()
         Assert.False(tmpPool.IsDisposed)
         Assert.False(tmpPool.Visible)
+        Dim tmpExit As New FormClosingEventArgs(CloseReason.ApplicationExitCall, False)
+        GetType(frmPool).GetMethod("frmPool_FormClosing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tmpPool, New Object() {Nothing, tmpExit})
+        Assert.False(tmpExit.Cancel)
 
         Dim tmpLine As New ucLineV With {.Size = New Size(10, 20)}
         Using tmpBitmap As New Bitmap(10, 20)

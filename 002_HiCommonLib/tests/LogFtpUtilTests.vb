@@ -23,6 +23,17 @@ Public Class LogFtpUtilTests
             Assert.Equal("Main", tmpMessages(0).mClass)
             Assert.Equal("a,b", tmpMessages(0).mText)
         Next
+
+        ' Without a folder the file goes to the working folder.
+        Dim tmpCurrent As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = NewTempFolder()
+        Try
+            Dim tmpLog As New HiLog(Nothing, "app.txt", LogUnitInAFile.Year, LogFileType.TXT, 0, 0, "")
+            tmpLog.Write(tmpWhen, "Info", "Main", "x")
+            Assert.True(File.Exists("2024_app.txt"))
+        Finally
+            Environment.CurrentDirectory = tmpCurrent
+        End Try
     End Sub
 
     <Fact>
@@ -55,7 +66,7 @@ Public Class LogFtpUtilTests
             Assert.True(tmpClient.UploadFile(tmpLocal, "docs/a.txt"))
             Assert.True(tmpClient.FtpFileExists("docs/a.txt"))
             Assert.Equal(5L, tmpClient.GetFtpFileSize("docs/a.txt"))
-            Assert.Contains("docs", tmpClient.ListDirectory(""))
+            Assert.Equal(New String() {"docs"}, tmpClient.ListDirectory("").ToArray)
 
             Dim tmpRootListing As FtpDirectory = tmpClient.ListDirectoryDetails("")
             Assert.True(tmpRootListing.Find(Function(f) f.mName = "docs").mIsDirectory)
@@ -76,6 +87,12 @@ Public Class LogFtpUtilTests
         Finally
             tmpServer.Kill()
         End Try
+
+        ' A host that makes no URI is reported, and the listing is Nothing.
+        Using tmpCloser As New MessageBoxCloser
+            Assert.Null(New HiFtpClient("bad host", False).ListDirectory(""))
+            Assert.True(tmpCloser.mCount > 0)
+        End Using
     End Sub
 
     Private Sub WaitForPort(ByVal tmpPort As Integer)
@@ -145,5 +162,6 @@ Public Class LogFtpUtilTests
         Assert.Equal(HorizontalAlignment.Right, tmpColumn.mTextAlign)
         Dim tmpCommand As HiListViewSupportCommand = New HiListViewSupportCommandConverter().ConvertFrom(Nothing, Nothing, "hide,1")
         Assert.Equal("Hide,Enable", tmpCommand.ToString)
+        Assert.True(New HiListViewSupportCommandConverter().CanConvertFrom(Nothing, GetType(String)))
     End Sub
 End Class
