@@ -74,7 +74,7 @@ Public Class HiCalendarMonthCell
                 tmpBox.SelectionAddDate(mDate)
             End If
         Else
-            tmpBox.SelectionClear()
+            ' In single selection SelectionAddDate replaces the selection itself.
             tmpBox.SelectionAddDate(mDate)
         End If
         tmpBox.mLastSelectedCell = Me
