@@ -27,7 +27,7 @@ namespace AlarmCallerEditor
         {
             // Path from the telecom directory to the ADN file. SelectFixRecordFile selects each ID
             // in turn, so the order matters.
-            short[] aFieldIDList =new short[]{0x7F10,0x6F3A};
+            short[] aFieldIDList =new short[]{APDUUtil.FileIDForTELCOM,APDUUtil.FileIDForADN};
              byte ADNRecordLength = 0;
           int ADNFileSize = 0;
           int ADNMaxRecords = 0;
@@ -307,7 +307,7 @@ namespace AlarmCallerEditor
         public static bool SelectSMSFile(ICard tmpICard, out byte tmpRecordLength, out int tmpFileSize, out int tmpMaxRecords, out string tmpErrorMessage)
         {
             // Same directory as the ADN file, ending at the SMS record file.
-            short[] aFieldIDList = new short[] { 0x7F10, 0x6F3C };
+            short[] aFieldIDList = new short[] { APDUUtil.FileIDForTELCOM, APDUUtil.FileIDForSMS };
             byte SMSRecordLength = 0;
             int SMSFileSize = 0;
             int SMSMaxRecords = 0;
@@ -484,7 +484,7 @@ namespace AlarmCallerEditor
         public static bool SelectIMSIFile(ICard tmpICard, out string tmpErrorMessage)
         {
             // The IMSI path starts from the GSM directory, not the telecom directory.
-            short[] aSelectedFileIDArray = new short[] { 0x7F20, 0x6F07 };
+            short[] aSelectedFileIDArray = new short[] { APDUUtil.FileIDForGSM, APDUUtil.FileIDForIMSI };
             APDUResponse aSelAPDUResponse = null;
             string tmpMessage;
             bool result;
@@ -560,7 +560,7 @@ namespace AlarmCallerEditor
         public static bool SelectSMSPFile(ICard tmpICard, out byte tmpRecordLength, out int tmpFileSize, out int tmpMaxRecords, out string tmpErrorMessage)
         {
             // The SMSP file sits in the same directory as the ADN and SMS files.
-            short[] aFilePathIDs = new short[] { 0x7F10, 0x6F42 };
+            short[] aFilePathIDs = new short[] { APDUUtil.FileIDForTELCOM, APDUUtil.FileIDForSMSP };
             byte SMSPRecordLength = 0;
             int SMSPFileSize = 0;
             int SMSPMaxRecords = 0;
@@ -690,7 +690,7 @@ namespace AlarmCallerEditor
         /// <returns></returns>
         public static bool SelectMSISDNFile(ICard tmpICard, out byte tmpRecordLength, out int tmpFileSize, out int tmpMaxRecords, out string tmpErrorMessage)
         {
-            short[] aFilePathIDs = new short[] { 0x7F10, 0x6F40 };
+            short[] aFilePathIDs = new short[] { APDUUtil.FileIDForTELCOM, APDUUtil.FileIDForMSISDN };
             byte MSISDNRecordLength = 0;
             int MSISDNFileSize = 0;
             int MSISDNMaxRecords = 0;
@@ -806,7 +806,7 @@ namespace AlarmCallerEditor
         {
             // The ICCID file is selected from the master file, so this path works from any current
             // directory.
-            short[] aSelectedFileIDArray = new short[] { 0x3F00, 0x2FE2 };
+            short[] aSelectedFileIDArray = new short[] { 0x3F00, APDUUtil.FileIDForICCID };
             APDUResponse aAPDUResponse = null;
             string tmpMessage;
             bool result;
