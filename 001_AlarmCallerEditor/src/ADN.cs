@@ -45,7 +45,7 @@ namespace AlarmCallerEditor {
                 byte lChar;
                 int lIDLength;
                 string lID;
-                UnicodeEncoding lBigEndianUsicodeEncoding = new UnicodeEncoding(true, false);
+                UnicodeEncoding lBigEndianUnicodeEncoding = new UnicodeEncoding(true, false);
                 bool bContinueLoop;
                 int i;
 
@@ -70,7 +70,7 @@ namespace AlarmCallerEditor {
                     // A leading 0x80 marks a big-endian UCS-2 name. That marker byte is skipped,
                     // so it is not counted in the text length.
                     if (mRawData[0x0] == 0x80) {
-                        lID = lBigEndianUsicodeEncoding.GetString(mRawData, 0x01, lIDLength - 1);
+                        lID = lBigEndianUnicodeEncoding.GetString(mRawData, 0x01, lIDLength - 1);
                     } else {
                         lID = Encoding.ASCII.GetString(mRawData, 0x00, lIDLength);
                     }
@@ -172,11 +172,11 @@ namespace AlarmCallerEditor {
             if (SIMUtil.IsAsciiText(tmpID)) {
                 IDBytes = Encoding.ASCII.GetBytes(tmpID);
             } else {
-                byte[] bigEndianUsicodeBytes;
-                bigEndianUsicodeBytes = Encoding.BigEndianUnicode.GetBytes(tmpID);
-                IDBytes = new byte[bigEndianUsicodeBytes.Length + 1];
+                byte[] bigEndianUnicodeBytes;
+                bigEndianUnicodeBytes = Encoding.BigEndianUnicode.GetBytes(tmpID);
+                IDBytes = new byte[bigEndianUnicodeBytes.Length + 1];
                 IDBytes[0] = 0x80;
-                bigEndianUsicodeBytes.CopyTo(IDBytes, 1);
+                bigEndianUnicodeBytes.CopyTo(IDBytes, 1);
             }
 
             byte[] lPhoneBCDnumbers;

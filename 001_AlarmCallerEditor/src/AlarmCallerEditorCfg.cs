@@ -98,16 +98,16 @@ namespace AlarmCallerEditor {
             if(tmpICard == null) { tmpErrorMessage = AlarmCallerEditorCfgResx.strSaveNotifyTargetsFailedICardIsNull; return false; }
             // With no targets nothing is written and the save counts as successful.
             if((mNotifyTargets == null) || (mNotifyTargets.Count <= 0)) return true;
-            byte tmpADNFileID = 0;
-            int tmpADNCount = 0;
-            int tmpMaxADNLen = 0;
+            byte tmpADNRecordLength = 0;
+            int tmpADNFileSize = 0;
+            int tmpADNMaxRecords = 0;
             string tmpUserInfo = null;
-            bool tmpSelectResult = SIMUtil.SelectADNFile(tmpICard, out tmpADNFileID, out tmpADNCount, out tmpMaxADNLen, out tmpUserInfo);
-            if(!tmpSelectResult) { tmpErrorMessage = AlarmCallerEditorCfgResx.strSaveNotifyTargetsFailedSelectADNFileFailed + "\n" + tmpUserInfo; return false; }
+            bool tmpResult = SIMUtil.SelectADNFile(tmpICard, out tmpADNRecordLength, out tmpADNFileSize, out tmpADNMaxRecords, out tmpUserInfo);
+            if(!tmpResult) { tmpErrorMessage = AlarmCallerEditorCfgResx.strSaveNotifyTargetsFailedSelectADNFileFailed + "\n" + tmpUserInfo; return false; }
             // Each target needs its own phonebook record, so more targets than the card holds is
             // rejected before anything is written.
-            if(mNotifyTargets.Count > tmpMaxADNLen) {
-                tmpErrorMessage = string.Format(AlarmCallerEditorCfgResx.strSaveNotifyTargetsFailedTheNumberOfContactsExceedsPhonebookCapacityInTheSIMCard, mNotifyTargets.Count.ToString(), tmpMaxADNLen.ToString());
+            if(mNotifyTargets.Count > tmpADNMaxRecords) {
+                tmpErrorMessage = string.Format(AlarmCallerEditorCfgResx.strSaveNotifyTargetsFailedTheNumberOfContactsExceedsPhonebookCapacityInTheSIMCard, mNotifyTargets.Count.ToString(), tmpADNMaxRecords.ToString());
                 return false;
             }
             //写入固定通知号码记录
@@ -119,13 +119,13 @@ namespace AlarmCallerEditor {
                 tmpADN = new ADN();
                 // A voice target's name gets the "V" plus repeat count prefix, as on the SIM.
                 string tmpPhoneID = (tmpNotifyTarget.mbByVoice ? "V" + tmpNotifyTarget.mVoiceRepeatCount : "") + tmpNotifyTarget.mPhoneID;
-                tmpSelectResult = tmpADN.Make(tmpPhoneID, tmpNotifyTarget.PhoneNumber, tmpADNFileID, out tmpUserInfo);
-                if(!tmpSelectResult) { tmpErrorMessage = AlarmCallerEditorCfgResx.strSaveNotifyTargetsFailedInvalidContactsData + "\n" + tmpUserInfo; return false; }
+                tmpResult = tmpADN.Make(tmpPhoneID, tmpNotifyTarget.PhoneNumber, tmpADNRecordLength, out tmpUserInfo);
+                if(!tmpResult) { tmpErrorMessage = AlarmCallerEditorCfgResx.strSaveNotifyTargetsFailedInvalidContactsData + "\n" + tmpUserInfo; return false; }
                 APDUResponse tmpWriteRecordResponse = null;
                 tmpUserInfo = null;
-                tmpSelectResult = APDUUtil.WriteRecord(tmpICard, (byte)(i + 1), tmpADNFileID, tmpADN.RawData, out tmpWriteRecordResponse, out tmpUserInfo);
+                tmpResult = APDUUtil.WriteRecord(tmpICard, (byte)(i + 1), tmpADNRecordLength, tmpADN.RawData, out tmpWriteRecordResponse, out tmpUserInfo);
                 // Stops at the first failed write, so earlier records may already be written.
-                if(!tmpSelectResult) { tmpErrorMessage = AlarmCallerEditorCfgResx.strSaveNotifyTargetsFailedWriteRecordCommandFailed + "\n" + tmpUserInfo; return false; }
+                if(!tmpResult) { tmpErrorMessage = AlarmCallerEditorCfgResx.strSaveNotifyTargetsFailedWriteRecordCommandFailed + "\n" + tmpUserInfo; return false; }
             }
             return true;
         }

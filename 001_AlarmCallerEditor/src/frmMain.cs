@@ -174,17 +174,17 @@ namespace AlarmCallerEditor
 
             bool tmpOK;
             APDUResponse tmpAPDUResponse;
-            string tmpN, tmpTip;
+            string tmpMessage, tmpTip;
 
-            bool tmpbLoop_0 = true;
-            while (tmpbLoop_0)
+            bool tmpbReadLoop = true;
+            while (tmpbReadLoop)
             {
 
-                string tmpAPDUName = "";
+                string tmpIMSIText = "";
                 tmpAPDUResponse = null;
-                tmpN = "";
+                tmpMessage = "";
 
-                tmpOK = SIMUtil.ReadIMSIFile(tmpICard, out tmpAPDUName, out tmpAPDUResponse, out tmpN);
+                tmpOK = SIMUtil.ReadIMSIFile(tmpICard, out tmpIMSIText, out tmpAPDUResponse, out tmpMessage);
                 if (tmpOK)
                     return true;  
 
@@ -210,8 +210,8 @@ namespace AlarmCallerEditor
 
                 // After a wrong PIN the prompt comes back with an error tip. Cancelling the dialog
                 // is the only other way out of this loop.
-                bool tmpbLoop_1 = true;
-                while (tmpbLoop_1)
+                bool tmpbPINLoop = true;
+                while (tmpbPINLoop)
                 {
                  
                     using (frmPINCode tmpfrmPINCode = new frmPINCode())
@@ -221,11 +221,11 @@ namespace AlarmCallerEditor
                         if (!tmpfrmPINCode.mOK)
                             return false;
                     
-                        tmpN = "";
-                        tmpOK = SIMUtil.VerifyCHV(tmpICard, 1, tmpfrmPINCode.PINCode, out tmpN);
+                        tmpMessage = "";
+                        tmpOK = SIMUtil.VerifyCHV(tmpICard, 1, tmpfrmPINCode.PINCode, out tmpMessage);
                         if (tmpOK)
                         {
-                            tmpbLoop_1 = false;
+                            tmpbPINLoop = false;
                             // Leaving the inner loop goes back round the outer loop, which reads the
                             // IMSI again with the PIN now verified.
                             continue;  
@@ -238,18 +238,18 @@ namespace AlarmCallerEditor
             } 
 
             tmpAPDUResponse = null;
-            tmpN = "";
-            tmpOK = SIMUtil.SelectIMSIFile(tmpICard, out tmpN);
+            tmpMessage = "";
+            tmpOK = SIMUtil.SelectIMSIFile(tmpICard, out tmpMessage);
             if (!tmpOK)
             {
-                tmpErrorMessage = frmMainResx.strReadIMSIAndVerifyPINFailedSelectIMSIFileFailed + "\n" + tmpN;
+                tmpErrorMessage = frmMainResx.strReadIMSIAndVerifyPINFailedSelectIMSIFileFailed + "\n" + tmpMessage;
                 return false;
             }
 
 
             tmpAPDUResponse = null;
-            tmpN = "";
-            tmpOK = APDUUtil.ReadBinary(tmpICard, 0, 9, out tmpAPDUResponse, out tmpN);
+            tmpMessage = "";
+            tmpOK = APDUUtil.ReadBinary(tmpICard, 0, 9, out tmpAPDUResponse, out tmpMessage);
             if (!tmpOK)
             {
                 if (tmpAPDUResponse.SW1 == 0x98 && tmpAPDUResponse.SW2 == 0x04)
@@ -383,7 +383,7 @@ namespace AlarmCallerEditor
         /// </summary>
         public void WriteToSIM()
         {
-            string erroMessage;
+            string errorMessage;
             bool tmpOK;
             DialogResult tmpDR;
 
@@ -393,7 +393,7 @@ namespace AlarmCallerEditor
 
             if (!mSIMCard.IsConnected)
             {
-                erroMessage = "Write to SIM failed!\nSIM card is not connected.";
+                errorMessage = "Write to SIM failed!\nSIM card is not connected.";
             }
             else
             {
@@ -402,16 +402,16 @@ namespace AlarmCallerEditor
                 {
                     // An empty message means the step has already told the user, so no further box
                     // is shown.
-                    erroMessage = "";
+                    errorMessage = "";
                 }
                 else
                 {
 
-                    erroMessage = "";
+                    errorMessage = "";
                     tmpOK = CheckBeforeWriteToSIM();
                     if (!tmpOK)
                     {
-                        erroMessage = "";
+                        errorMessage = "";
                     }
                     else
                     {
@@ -419,18 +419,18 @@ namespace AlarmCallerEditor
                             MessageBoxButtons.OKCancel, MessageBoxIcon.Warning);
                         if (tmpDR == DialogResult.OK)
                         {
-                            tmpOK = WriteADNToSIM(out erroMessage);
+                            tmpOK = WriteADNToSIM(out errorMessage);
                             if (!tmpOK)
                             {
-                                erroMessage = frmMainResx.strWriteToSIMFailedWriteNotifyTargetsToSIMCardFailed + "\n" + erroMessage;
+                                errorMessage = frmMainResx.strWriteToSIMFailedWriteNotifyTargetsToSIMCardFailed + "\n" + errorMessage;
                             }
                             else
                             {
 
-                                tmpOK = WriteSMSToSIM(out erroMessage);
+                                tmpOK = WriteSMSToSIM(out errorMessage);
                                 if (!tmpOK)
                                 {
-                                    erroMessage = frmMainResx.strWriteToSIMFailedWriteSMSToSIMCardFailed + "\n" + erroMessage;
+                                    errorMessage = frmMainResx.strWriteToSIMFailedWriteSMSToSIMCardFailed + "\n" + errorMessage;
                                 }
                                 else
                                 {
@@ -448,9 +448,9 @@ namespace AlarmCallerEditor
 
             Cursor = tmpCur;
 
-            if (erroMessage != null && erroMessage.Length > 0)
+            if (errorMessage != null && errorMessage.Length > 0)
             {
-                MessageBox.Show(erroMessage, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show(errorMessage, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
         }
 
@@ -514,11 +514,11 @@ namespace AlarmCallerEditor
 
             }
 
-            string tmpErrorMesssage;
-            bool tmpOK = SIMUtil.WriteADNFile(mSIMCard.ICard, tmpIDANDialingNumberList, out tmpErrorMesssage);
+            string tmpMessage;
+            bool tmpOK = SIMUtil.WriteADNFile(mSIMCard.ICard, tmpIDANDialingNumberList, out tmpMessage);
             if (!tmpOK)
             {
-                tmpErrorMessage = frmMainResx.strWriteADNToSIMFailedWriteADNFileToSIMCardFailed + "\n" + tmpErrorMesssage;
+                tmpErrorMessage = frmMainResx.strWriteADNToSIMFailedWriteADNFileToSIMCardFailed + "\n" + tmpMessage;
                 return false;
             }
 
@@ -572,13 +572,13 @@ namespace AlarmCallerEditor
 
             }
 
-            string tmpErrorMesssage;
+            string tmpMessage;
 
             bool tmpOK;
-            tmpOK = SIMUtil.WriteSMSFile(mSIMCard.ICard, tmpStringList, out tmpErrorMesssage);
+            tmpOK = SIMUtil.WriteSMSFile(mSIMCard.ICard, tmpStringList, out tmpMessage);
             if (!tmpOK)
             {
-                tmpErrorMessage = frmMainResx.strWriteSMSToSIMFailedWriteSMSFileToSIMCardFailed + "\n" + tmpErrorMesssage;
+                tmpErrorMessage = frmMainResx.strWriteSMSToSIMFailedWriteSMSFileToSIMCardFailed + "\n" + tmpMessage;
                 return false;
             }
 
