@@ -83,13 +83,11 @@ namespace AlarmCallerEditor {
         public string DialingNumber {
             get {
                 string lPhoneNumber;
-                bool bContinueLoop;
 
                 byte lChar, lLowBCDNibble, lHighBCDNibble;
                 byte[] lPhoneUTF8Bytes = new byte[0xFF];
 
                 lPhoneNumber = null;
-                bContinueLoop = true;
 
                 int lIndex = -1;
                 // The length byte counts the type byte plus the BCD bytes, so the digits start two
@@ -103,7 +101,6 @@ namespace AlarmCallerEditor {
                     // A nibble of 0xF pads an odd digit count and ends the number. Each byte holds
                     // the first digit in its low nibble.
                     if (lLowBCDNibble == 0x0F) {
-                        bContinueLoop = false;
                         break;
                     }
                     lIndex += 1;
@@ -121,7 +118,6 @@ namespace AlarmCallerEditor {
                     lHighBCDNibble = (byte)(lChar & 0xF0);
                     lHighBCDNibble >>= 4;
                     if (lHighBCDNibble == 0x0F) {
-                        bContinueLoop = false;
                         break;
                     }
                     lIndex += 1;
@@ -181,7 +177,7 @@ namespace AlarmCallerEditor {
 
             byte[] lPhoneBCDnumbers;
             lPhoneBCDnumbers = Encoding.ASCII.GetBytes(tmpPhoneNumber);
-            int i1, i2, i3;
+            int i1, i3;
             // The name is cut to fit the space before the tail, and the rest is padded with 0xFF.
             // A cut UCS-2 name can lose half of a character.
             for (i1 = 0; i1 < tmpRecordLength - 14; i1++) {
@@ -197,7 +193,6 @@ namespace AlarmCallerEditor {
             i1 += 1;
             // 0x81 is written as the number type byte.
             mRawData[i1] = 0x81;
-            i2 = 0;
             i3 = 0;
             byte lLowBCDNibble, lHighBCDNibble;
             // All ten BCD bytes are always written, with 0xF padding after the last digit. Digits

@@ -33,16 +33,13 @@ namespace AlarmCallerEditor {
             PhoneText = "";
             // Trim throws on null input.
             string text = tmpPhoneData.Trim();
-            Boolean flag = !string.IsNullOrEmpty(text);
-            if(!flag) return;
+            if(string.IsNullOrEmpty(text)) return;
             // Data starting with "V" or "v" is a voice setting and not a phone number; the second
             // character, if it is a digit, gives the count, e.g. "V3" gives voice with 3 times.
-            flag = !text.ToUpper().StartsWith("V");
-            if(!flag) {
+            if(text.ToUpper().StartsWith("V")) {
                 IsVoice = true;
                 int timesInt = 0;
-                flag = text.Length >= 2 && Char.IsDigit(text[1]);
-                if(flag) { timesInt = (int)Char.GetNumericValue(text[1]); }
+                if(text.Length >= 2 && Char.IsDigit(text[1])) { timesInt = (int)Char.GetNumericValue(text[1]); }
                 VoiceTimes = timesInt;
             } else {
                 // Only non-voice data keeps the text as the phone number.

@@ -410,7 +410,7 @@ namespace AlarmCallerEditor
 		{
 			// Status asks for a fixed 26 bytes, and a shorter reply is rejected before the status
 			// word is looked at.
-			const byte cFIDFilesStatusLength = (byte)26;
+			const byte cFIDFilesStatusLength = 26;
 			APDUResponse tmpAPDUResponseTemp;
 			APDUCommand tmpAPDUCommand;
 
@@ -704,9 +704,6 @@ namespace AlarmCallerEditor
 	/// </summary>
 	public class SIMCard
 	{
-		private bool bIsNationalNumberIMSI;
-		private string IMSI;
-
 		public bool IsConnected
 		{
 			get
@@ -733,8 +730,6 @@ namespace AlarmCallerEditor
 		// Returned true indicates the connection was successfully established.
 		public bool Connect(out string tmpErrorMessage)
 		{
-			APDUResponse tmpAPDUResponse = null;
-
 			tmpErrorMessage = null;
 
 			// Get readers array to get first reader name.
@@ -769,8 +764,6 @@ namespace AlarmCallerEditor
 		// Returned true indicates the connection was successfully established.
 		public bool ConnectAndCheckPINCodeProtection(out string tmpErrorMessage)
 		{
-			APDUResponse tmpAPDUResponse = null;
-
 			tmpErrorMessage = null;
 
 			// Get readers array to get first reader name.

@@ -538,7 +538,6 @@ namespace AlarmCallerEditor
             if (!result)
             {
                 tmpErrorMessage = "SIMUtil.ReadIMSIFileFile() failed: Call ReadBinary failed!\n" + tmpMessage;
-                tmpAPDUResponse = tmpAPDUResponse;
                 return false;
             }
             // The 8 bytes after the length byte are turned into text as BCD nibbles, and the
@@ -860,7 +859,6 @@ namespace AlarmCallerEditor
             if (!result)
             {
                 tmpErrorMessage = "SIMUtil.ReadICCIDFileFile() failed: Call ReadBinary failed!\n" + tmpMessage;
-                tmpAPDUResponse = tmpAPDUResponse;
                 return false;
             }
             // The bytes are shown to the user as hex, with no further decoding.
@@ -922,7 +920,6 @@ namespace AlarmCallerEditor
         public static bool GetPINRemainingTryCount(ICard tmpICard, out int tmpPINRemainingTryCount, out string tmpErrorMessage)
         {
             APDUResponse aAPDUResponse=null;
-            System.Text.StringBuilder tmpP3Data=new StringBuilder("");
             
             tmpPINRemainingTryCount = 0;
             tmpErrorMessage= null;
@@ -1223,10 +1220,7 @@ namespace AlarmCallerEditor
         public static bool IsAsciiText(string tmpText)
         {
             int tmpCharValue;
-            bool result=true;
             int idx = 0;
-            int tmpChineseCharUpper = Convert.ToInt32("9fff", 16);
-            int tmpChineseCharLower = Convert.ToInt32("4e00", 16);
            
             while (idx < tmpText.Length)
             {
@@ -1255,8 +1249,6 @@ namespace AlarmCallerEditor
             int DataIndex = 0;
             while (DataIndex < tmpSourceBytes.Length)
             {
-                byte data = tmpSourceBytes[DataIndex];
-
                 // tmp7BitsCodeByteArray[DataIndex]A字元為字元對映在 Ascii 7Bits 編碼屬於 0-27 的 ASCII GSM 碼或 GSM 為擴充碼(GSM 0x1B 字元後面跟著的那個字元)
                 if (((tmpSourceBytes[DataIndex] == 0x0a) || // 換行
                     (tmpSourceBytes[DataIndex] == 0x0d) ||  //
@@ -1395,8 +1387,6 @@ namespace AlarmCallerEditor
             int DataIndex = 0;
             while (DataIndex < tmpSourceBytes.Length)
             {
-                byte data = tmpSourceBytes[DataIndex];
-
                 // tmp7BitsCodeByteArray[DataIndex]A字元為字元對映在 Ascii 7Bits 編碼屬於 0-27 的 ASCII GSM 碼或 GSM 為擴充碼(GSM 0x1B 字元後面跟著的那個字元)
                 if (((tmpSourceBytes[DataIndex] == 0x0a) || // 換行
                     (tmpSourceBytes[DataIndex] == 0x0d) ||  //

@@ -40,7 +40,6 @@ namespace AlarmCallerEditor
          private ImageList imageList16x16;
          private PictureBox pictureBox1;
          private ImageList imageList32x32;
-         private DataGridViewTextBoxColumn phoneIDDataGridViewTextBoxColumn;
          private DataGridViewTextBoxColumn DataGridViewTextBoxColumnZone;
          private DataGridViewTextBoxColumn alarmSMSTextDataGridViewTextBoxColumnAlarmSMSText;
          private DataGridViewTextBoxColumn DataGridViewTextBoxColumnResetSMSText;

@@ -307,16 +307,6 @@ namespace AlarmCallerEditor
                     tmpSMSList = SIMUtil.ReadSMSes(mSIMCard.ICard, out tmpErrorMessage);
                     if (tmpErrorMessage == null)
                     {
-                        // This summary and the ADN one below are built but never shown or logged.
-                        StringBuilder tmpsb = new StringBuilder("ReadSMSes[" + tmpSMSList.Count.ToString() + "] OK!\n");
-                        for (int i = 0; i < tmpSMSList.Count; i++)
-                        {
-                            tmpsb.Append((i + 1).ToString() + ":");
-                            if (tmpSMSList[i] != null)
-                                tmpsb.Append(tmpSMSList[i].Text);
-                            tmpsb.Append("\n");
-                        }
-
                         mSMSAlarmCallerCfg.LoadSMS(tmpSMSList);
 
                         dgvAlarmZone.Refresh();
@@ -325,16 +315,6 @@ namespace AlarmCallerEditor
                         tmpADNList = SIMUtil.ReadADNs(mSIMCard.ICard, out tmpErrorMessage);
                         if (tmpErrorMessage == null)
                         {
-                            tmpsb = new StringBuilder("ReadADNs[" + tmpADNList.Count.ToString() + "] OK!\n");
-                            for (int i = 0; i < tmpADNList.Count; i++)
-                            {
-                                tmpsb.Append((i + 1).ToString() + ":");
-                                if (tmpADNList[i] != null)
-                                    tmpsb.Append(tmpADNList[i].ID + "=" + tmpADNList[i].DialingNumber);
-                                tmpsb.Append("\n");
-                            }
-
-
                             // The grid is unbound while LoadADN refills the list (Mono's grid
                             // throws when a bound list that allows new rows grows), and setting
                             // the source again rebinds it to the same list instance. Emptying the
@@ -464,7 +444,6 @@ namespace AlarmCallerEditor
             string errorMessage;
             string tmpErrorMessage = "";
 
-            tmpErrorMessage = "";
             bool tmpOK = mSMSAlarmCallerCfg.Validate(false, out tmpErrorMessage);
             if (!tmpOK)
             {
@@ -492,13 +471,11 @@ namespace AlarmCallerEditor
             List<IDAndDialingNumber> tmpIDANDialingNumberList = new List<IDAndDialingNumber>();
             IDAndDialingNumber tmpIDANDialingNumber;
 
-            string tmpmsg = "";
             for (int i = 0; i < mSMSAlarmCallerCfg.mNotifyTargets.Count; i++)
             {
                
                 tmpnt = mSMSAlarmCallerCfg.mNotifyTargets[i];
 
-                tmpS = "";
                 tmpS = tmpnt.mPhoneID;
 
                 if (tmpnt.mbByVoice && tmpnt.mVoiceRepeatCount>=0)
@@ -508,9 +485,6 @@ namespace AlarmCallerEditor
 
                 tmpIDANDialingNumber = new IDAndDialingNumber(tmpS, tmpnt.PhoneNumber);
                 tmpIDANDialingNumberList.Add(tmpIDANDialingNumber);
-
-                // This debug listing is built but never used.
-                tmpmsg += i.ToString() + ":" + tmpS + "," + tmpnt.PhoneNumber + "\n";
 
             }
 
@@ -541,7 +515,6 @@ namespace AlarmCallerEditor
             List<string> tmpStringList = new List<string>();
 
 
-            string tmpmsg = "";
             for (int i = 0; i < mSMSAlarmCallerCfg.mAlarmZones.Length; i++)
             {
               
@@ -556,8 +529,6 @@ namespace AlarmCallerEditor
                     tmpS += tmpAlarmZone.AlarmSMSText;
                     tmpStringList.Add(tmpS);
 
-                    tmpmsg += tmpStringList.Count + ":" + tmpS + "\n";
-
                 }
 
                 tmpS = "R" + tmpAlarmZone.Zone.ToString();  
@@ -565,8 +536,6 @@ namespace AlarmCallerEditor
                 {
                     tmpS += tmpAlarmZone.ResetSMSText;
                     tmpStringList.Add(tmpS);
-
-                    tmpmsg += tmpStringList.Count + ":" + tmpS + "\n";
 
                 }
 
@@ -709,7 +678,7 @@ namespace AlarmCallerEditor
             if ((!File.Exists(tmpFP)))
             {
                 tmpMs = string.Format(frmMainResx.strLoadFromFileFailedFileIsNotFound, tmpFP);
-                DialogResult DR = MessageBox.Show(tmpMs, Application.ProductName + ": Load From File", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show(tmpMs, Application.ProductName + ": Load From File", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 
             }
             else
