@@ -21,7 +21,7 @@ Public Class StackedButtonGroup
     ''' </summary>
     Public ReadOnly Property IsOpen As Boolean
         Get
-            Return IIf(mucStackedButtonMenu.mCurrentOpenStackedButtonGroup Is Me, True, False)
+            Return mucStackedButtonMenu.mCurrentOpenStackedButtonGroup Is Me
         End Get
     End Property
     Public Function AddStackedButtonItem(tmpText As String, tmpImageKey As String, tmpClient As IClientOpenClose, tmpTag As Object) As StackedButtonItem

@@ -25,28 +25,28 @@ Public Class frmHiProgress
         Dim tmpRightGap As Integer = 4
         Dim tmpBottonGap As Integer = 4
 
-        Dim mNextLeft As Integer = tmpLeftGap
-        Dim mNextTop As Integer = tmpTopGap
+        Dim tmpNextLeft As Integer = tmpLeftGap
+        Dim tmpNextTop As Integer = tmpTopGap
 
         If Not (PicImage.Image Is Nothing) Then
-            PicImage.Location = New Point(mNextLeft, mNextTop)
+            PicImage.Location = New Point(tmpNextLeft, tmpNextTop)
             ' With the designer's 32x32 picture, the labels start at x = 4 + 32 + 4 = 40.
-            mNextLeft += PicImage.Height + tmpBottonGap
+            tmpNextLeft += PicImage.Height + tmpBottonGap
         End If
-        lblSubject.Location = New Point(mNextLeft, mNextTop)
-        lblSubject.Width = Me.ClientRectangle.Left + Me.ClientRectangle.Width - mNextLeft - tmpRightGap
-        mNextTop += lblSubject.Height + tmpBottonGap
+        lblSubject.Location = New Point(tmpNextLeft, tmpNextTop)
+        lblSubject.Width = Me.ClientRectangle.Left + Me.ClientRectangle.Width - tmpNextLeft - tmpRightGap
+        tmpNextTop += lblSubject.Height + tmpBottonGap
 
-        lblMessage.Location = New Point(mNextLeft, mNextTop)
+        lblMessage.Location = New Point(tmpNextLeft, tmpNextTop)
         lblMessage.Width = lblSubject.Width
-        mNextLeft = tmpRightGap
-        mNextTop += lblMessage.Height + tmpBottonGap
+        tmpNextLeft = tmpRightGap
+        tmpNextTop += lblMessage.Height + tmpBottonGap
 
         ' Keeps the bar below the picture box even when the two labels together are shorter than
         ' the picture.
-        If mNextTop < PicImage.Top + PicImage.Height + tmpBottonGap Then mNextTop = PicImage.Top + PicImage.Height + tmpBottonGap
+        If tmpNextTop < PicImage.Top + PicImage.Height + tmpBottonGap Then tmpNextTop = PicImage.Top + PicImage.Height + tmpBottonGap
         ProgressBar.Width = Me.ClientRectangle.Width - tmpRightGap - tmpRightGap
-        ProgressBar.Location = New Point(mNextLeft, mNextTop)
+        ProgressBar.Location = New Point(tmpNextLeft, tmpNextTop)
 
         ' Resizes the window so the client area ends one gap below the bar. This raises
         ' SizeChanged, which runs the layout again, and that second pass gives the same height.

@@ -37,9 +37,7 @@ Public Class StackedButtonItem
 	Public Sub SelectMe()
 		If (Me.IsSelected = True) Then Exit Sub
 		If (StackedButtonMenu.SelectedStackedButtonItem IsNot Nothing) Then
-			Dim SelectedStackedButtonItem = StackedButtonMenu.SelectedStackedButtonItem
-			Dim tmpUnselect = SelectedStackedButtonItem.UnselectMe()
-			If (tmpUnselect = False) Then Exit Sub
+			If (StackedButtonMenu.SelectedStackedButtonItem.UnselectMe() = False) Then Exit Sub
 		End If
 		StackedButtonMenu.mSelectedStackedButtonItem = Me
 		Using tmpGraphics As Graphics = StackedButtonMenu.CreateGraphics
@@ -47,8 +45,7 @@ Public Class StackedButtonItem
 		End Using
 
 		If (Me.mClient IsNot Nothing) Then
-			Dim tmpClient = Me.mClient
-			tmpClient.ClientOpen()
+			Me.mClient.ClientOpen()
 		End If
 	End Sub
 	''' <summary>
@@ -58,9 +55,7 @@ Public Class StackedButtonItem
 	Public Function UnselectMe() As Boolean
 		Dim tmpSelectedStackedButtonItem = StackedButtonMenu.SelectedStackedButtonItem
 		If (tmpSelectedStackedButtonItem.mClient IsNot Nothing) Then
-			Dim tmpClient = tmpSelectedStackedButtonItem.mClient
-			Dim tmpClientClose = tmpClient.ClientClose
-			If (tmpClientClose = False) Then Return False
+			If (tmpSelectedStackedButtonItem.mClient.ClientClose() = False) Then Return False
 		End If
 		Return True
 	End Function
@@ -77,8 +72,8 @@ Public Class StackedButtonItem
 		tmpGraphics.FillRectangle(tmpBrush, Me.mRect)
 
 		If (Me.mRectImage.IsEmpty = False) Then
-			Dim image1 As Image = StackedButtonMenu.mImageList.Images(mImageKey)
-			tmpGraphics.DrawImage(image1, mRectImage.Location)
+			Dim tmpImage As Image = StackedButtonMenu.mImageList.Images(mImageKey)
+			tmpGraphics.DrawImage(tmpImage, mRectImage.Location)
 		End If
 		If (mRectText.IsEmpty = False) Then
 			' The text uses the control's Font and ForeColor, not ForeFont.
@@ -140,8 +135,8 @@ Partial Public Class ucStackedButtonMenu
 	Public Sub LayoutFormObj()
 		mRectContent = ClientRectangle
 		Dim top As Integer = mRectContent.Y
-		For Each StackedButtonGroup As StackedButtonGroup In mStackedButtonGroups
-			StackedButtonGroup.LayoutFormObj(top)
+		For Each tmpStackedButtonGroup As StackedButtonGroup In mStackedButtonGroups
+			tmpStackedButtonGroup.LayoutFormObj(top)
 			top += mRowGap
 		Next
 		Invalidate()
@@ -292,13 +287,13 @@ Partial Public Class ucStackedButtonMenu
 	''' The first group created becomes the open group until Clear resets it.
 	''' </summary>
 	Public Function CreateStackedButtonGroup(ByVal tmpText As String, ByVal tmpImageKey As String) As StackedButtonGroup
-		Dim StackedButtonGroup = New StackedButtonGroup(tmpText, tmpImageKey)
-		StackedButtonGroup.mucStackedButtonMenu = Me
-		Me.mStackedButtonGroups.Add(StackedButtonGroup)
+		Dim tmpStackedButtonGroup = New StackedButtonGroup(tmpText, tmpImageKey)
+		tmpStackedButtonGroup.mucStackedButtonMenu = Me
+		Me.mStackedButtonGroups.Add(tmpStackedButtonGroup)
 		If (Me.mCurrentOpenStackedButtonGroup Is Nothing) Then
-			mCurrentOpenStackedButtonGroup = StackedButtonGroup
+			mCurrentOpenStackedButtonGroup = tmpStackedButtonGroup
 		End If
-		Return StackedButtonGroup
+		Return tmpStackedButtonGroup
 	End Function
 	''' <summary>
 	''' Clears the selection without asking the selected client to close, and does not repaint.
@@ -309,16 +304,13 @@ Partial Public Class ucStackedButtonMenu
 		mCurrentOpenStackedButtonGroup = Nothing
 	End Sub
 	Public Sub Draw(ByVal tmpGraphics As Graphics)
-		Dim tmpAnimationEnable As Boolean = False
-		If (Me.mAnimationEnable = True) Then tmpAnimationEnable = True
-
 		' State None draws every group at its last layout; any other state goes through
 		' DrawWithAnimation.
 		If (Me.mAnimationState = AnimationState.None) Then
 			tmpGraphics.Clear(BackColor)
 
-			For Each StackedButtonGroup As StackedButtonGroup In Me.mStackedButtonGroups
-				StackedButtonGroup.Draw(tmpGraphics)
+			For Each tmpStackedButtonGroup As StackedButtonGroup In Me.mStackedButtonGroups
+				tmpStackedButtonGroup.Draw(tmpGraphics)
 			Next
 		Else
 			DrawWithAnimation(tmpGraphics)
@@ -330,29 +322,29 @@ Partial Public Class ucStackedButtonMenu
 		Dim top = mRectContent.Y
 		Dim tmpOpenIndex As Integer = -1
 		For i = 0 To mStackedButtonGroups.Count - 1
-			Dim StackedButtonGroup = mStackedButtonGroups(i)
-			If (StackedButtonGroup.IsOpen = True) Then
+			Dim tmpStackedButtonGroup = mStackedButtonGroups(i)
+			If (tmpStackedButtonGroup.IsOpen = True) Then
 				tmpOpenIndex = i
 				Exit For
 			End If
-			StackedButtonGroup.LayoutFormObj(top)
-			StackedButtonGroup.Draw(tmpGraphics)
+			tmpStackedButtonGroup.LayoutFormObj(top)
+			tmpStackedButtonGroup.Draw(tmpGraphics)
 			top += mRowGap
 		Next
 		If (tmpOpenIndex > -1) Then
-			Dim tmpStackedButtonGroup = mStackedButtonGroups(tmpOpenIndex)
+			Dim tmpOpenStackedButtonGroup = mStackedButtonGroups(tmpOpenIndex)
 			Dim tmpTop = top
-			tmpStackedButtonGroup.LayoutFormObj(top)
-			tmpStackedButtonGroup.Draw(tmpGraphics)
+			tmpOpenStackedButtonGroup.LayoutFormObj(top)
+			tmpOpenStackedButtonGroup.Draw(tmpGraphics)
 			' Top is rebuilt from tmpTop, so the groups below start after the caption plus only
 			' the visible part of the content. Example: caption 36, content 200, progress 0.5 and
 			' gap 3 give tmpTop + 36 + 100 + 3.
-			top = tmpTop + tmpStackedButtonGroup.mRectCaption.Height + CInt(tmpStackedButtonGroup.mRectContent.Height * mAnimationProgress) + mRowGap
+			top = tmpTop + tmpOpenStackedButtonGroup.mRectCaption.Height + CInt(tmpOpenStackedButtonGroup.mRectContent.Height * mAnimationProgress) + mRowGap
 
 			For i2 = tmpOpenIndex + 1 To mStackedButtonGroups.Count - 1
-				Dim StackedButtonGroup2 = mStackedButtonGroups(i2)
-				StackedButtonGroup2.LayoutFormObj(top)
-				StackedButtonGroup2.Draw(tmpGraphics)
+				Dim tmpStackedButtonGroup = mStackedButtonGroups(i2)
+				tmpStackedButtonGroup.LayoutFormObj(top)
+				tmpStackedButtonGroup.Draw(tmpGraphics)
 				top += RowGap
 			Next
 		End If
@@ -407,23 +399,23 @@ Partial Public Class ucStackedButtonMenu
 		Dim tmpPoint As Point = PointToClient(MousePosition)
 
 		For i = 0 To mStackedButtonGroups.Count - 1
-			Dim StackedButtonGroup = mStackedButtonGroups(i)
+			Dim tmpStackedButtonGroup = mStackedButtonGroups(i)
 			' A caption hit opens that group and ends the search. Items are tested only inside an
 			' open group's content area.
-			If (StackedButtonGroup.mRectCaption.Contains(tmpPoint) = True) Then
-				StackedButtonGroup.OpenMe()
+			If (tmpStackedButtonGroup.mRectCaption.Contains(tmpPoint) = True) Then
+				tmpStackedButtonGroup.OpenMe()
 				Return
 			End If
-			If (StackedButtonGroup.IsOpen = True AndAlso StackedButtonGroup.mRectContent.Contains(tmpPoint) = True) Then
-				For i2 = 0 To StackedButtonGroup.mStackedButtonItems.Count - 1
-					Dim StackedButtonItem = StackedButtonGroup.mStackedButtonItems(i2)
-					If (StackedButtonItem.mRect.Contains(tmpPoint) = True) Then
+			If (tmpStackedButtonGroup.IsOpen = True AndAlso tmpStackedButtonGroup.mRectContent.Contains(tmpPoint) = True) Then
+				For i2 = 0 To tmpStackedButtonGroup.mStackedButtonItems.Count - 1
+					Dim tmpStackedButtonItem = tmpStackedButtonGroup.mStackedButtonItems(i2)
+					If (tmpStackedButtonItem.mRect.Contains(tmpPoint) = True) Then
 
 						' ItemClick is raised before SelectMe, so it fires even when the click
 						' hits the current item or a client refuses to close.
-						RaiseEvent ItemClick(StackedButtonItem)
+						RaiseEvent ItemClick(tmpStackedButtonItem)
 
-						StackedButtonItem.SelectMe()
+						tmpStackedButtonItem.SelectMe()
 						Exit For
 
 					End If

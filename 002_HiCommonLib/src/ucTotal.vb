@@ -56,7 +56,7 @@ Public Class ucTotal
             i = i - Me.lblTotal.Width
             Me.lblTotal.Location = New Point(i, j)
             If Me.lblTitle.Visible = True Then
-                i = i - 3 - Me.lblTitle.Width
+                i = i - mSpace - Me.lblTitle.Width
                 Me.lblTitle.Location = New Point(i, j)
             End If
         Else
@@ -65,15 +65,13 @@ Public Class ucTotal
             ' A hidden title (simple mode) leaves the count at x=0.
             If Me.lblTitle.Visible = True Then
                 Me.lblTitle.Location = New Point(i, j)
-                i = lblTitle.Location.X + lblTitle.Width + 3
+                i = lblTitle.Location.X + lblTitle.Width + mSpace
             End If
             Me.lblTotal.Location = New Point(i, j)
         End If
     End Function
 
     Private Sub ChangeValue(ByVal tmpNewValue As Integer)
-        Dim i As Integer = -1
-        Dim j As Integer = -1
         Dim tmpSubStr As String
         Dim tmpOldStr As String = ""
         tmpOldStr = Me.lblTotal.Text
