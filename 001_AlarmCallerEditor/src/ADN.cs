@@ -143,8 +143,8 @@ namespace AlarmCallerEditor {
             // Just make a blank ADN object
         }
 
-        public ADN(byte[] tmpRowData) {
-            mRawData = tmpRowData;
+        public ADN(byte[] tmpRawData) {
+            mRawData = tmpRawData;
         }
 
         /// <summary>
@@ -152,8 +152,8 @@ namespace AlarmCallerEditor {
         /// caller must pass a record length of at least 26, because the tail writes run to index
         /// length minus 14 plus 11.
         /// </summary>
-        public bool Make(string tmpID, string tmpPhoneNumber, int tmpRecordLength, out string tmpErrorMEssage) {
-            tmpErrorMEssage = "";
+        public bool Make(string tmpID, string tmpPhoneNumber, int tmpRecordLength, out string tmpErrorMessage) {
+            tmpErrorMessage = "";
             mRawData = new byte[tmpRecordLength];
 
             if (tmpPhoneNumber == null || tmpPhoneNumber.Length <= 0) {

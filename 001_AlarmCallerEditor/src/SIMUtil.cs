@@ -27,7 +27,7 @@ namespace AlarmCallerEditor
         {
             // Path from the telecom directory to the ADN file. SelectFixRecordFile selects each ID
             // in turn, so the order matters.
-            short[] aFieldIDList =new short[]{APDUUtil.FileIDForTELCOM,APDUUtil.FileIDForADN};
+            short[] aFilePathIDs =new short[]{APDUUtil.FileIDForTELCOM,APDUUtil.FileIDForADN};
              byte ADNRecordLength = 0;
           int ADNFileSize = 0;
           int ADNMaxRecords = 0;
@@ -47,7 +47,7 @@ namespace AlarmCallerEditor
           ADNFileSize = ADNMaxRecords = 0;
             tmpErrorMessage = "";
 
-          result = SelectFixRecordFile(tmpICard, aFieldIDList, out ADNRecordLength, out ADNFileSize, out ADNMaxRecords, out tmpErrorMessage);
+          result = SelectFixRecordFile(tmpICard, aFilePathIDs, out ADNRecordLength, out ADNFileSize, out ADNMaxRecords, out tmpErrorMessage);
           if (!result)
           {
               tmpErrorMessage = "SIMUtil.SelectADNFile() failed: Call SelectFixRecrodFile command failed!\n" + tmpErrorMessage;
@@ -307,7 +307,7 @@ namespace AlarmCallerEditor
         public static bool SelectSMSFile(ICard tmpICard, out byte tmpRecordLength, out int tmpFileSize, out int tmpMaxRecords, out string tmpErrorMessage)
         {
             // Same directory as the ADN file, ending at the SMS record file.
-            short[] aFieldIDList = new short[] { APDUUtil.FileIDForTELCOM, APDUUtil.FileIDForSMS };
+            short[] aFilePathIDs = new short[] { APDUUtil.FileIDForTELCOM, APDUUtil.FileIDForSMS };
             byte SMSRecordLength = 0;
             int SMSFileSize = 0;
             int SMSMaxRecords = 0;
@@ -327,7 +327,7 @@ namespace AlarmCallerEditor
             SMSRecordLength = 0;
             SMSFileSize = SMSMaxRecords = 0;
 
-            result = SelectFixRecordFile(tmpICard, aFieldIDList, out SMSRecordLength, out SMSFileSize, out SMSMaxRecords, out tmpErrorMessage);
+            result = SelectFixRecordFile(tmpICard, aFilePathIDs, out SMSRecordLength, out SMSFileSize, out SMSMaxRecords, out tmpErrorMessage);
             if (!result)
             {
                 tmpErrorMessage = "SIMUtil.SelectSMSFile() failed: Call SelectFixRecrodFile command failed!\n" + tmpErrorMessage;
