@@ -165,7 +165,7 @@ Public Class ucFormControlSwitchButton
          formWidth = mFormLocationAndSizeRelatedControl.Width()
          ' The height comes from the ratio: width 300 with ratio 1.5 gives height 200. With a
          ' ratio of zero or less, the form's current height stays.
-         If mFormWidthToHeightRatio > 0 Then formHeight = CInt(CSng(formWidth / mFormWidthToHeightRatio))
+         If mFormWidthToHeightRatio > 0 Then formHeight = CInt(formWidth / mFormWidthToHeightRatio)
       End If
 
       ' Location is in the parent's client coordinates, so the related control must have a parent
